@@ -1,5 +1,5 @@
 Imports RDO = Redemption
-Imports OL = Outlook
+Imports OL = Microsoft.Office.Interop.Outlook
 
 Namespace IFOutlook
     ''' <summary>
