@@ -25,7 +25,7 @@ Friend Class Shell32
 
     ' The signature of SHGetFileInfo (located in Shell32.dll)
     Private Declare Auto Function SHGetFileInfo Lib "Shell32.dll" ( _
-    ByRef pszPath As String, _
+    ByVal pszPath As String, _
     ByVal dwFileAttributes As Int32, _
     ByRef psfi As SHFILEINFO, _
     ByVal cbFileInfo As Int32, _
