@@ -1,0 +1,11 @@
+' Stand-in for Windows' explorer.exe as the add-in starts it: Shell("explorer.exe ""folder""") from
+' ContactEdit and Trackview, to show a folder. Here the folder is opened with xdg-open.
+Module Explorer
+    Sub Main(ByVal args As String())
+        If args.Length = 0 Then Return
+        Dim path As String = String.Join(" ", args)
+        Dim psi As New Diagnostics.ProcessStartInfo("xdg-open", """" & path & """")
+        psi.UseShellExecute = False
+        Diagnostics.Process.Start(psi)
+    End Sub
+End Module
