@@ -8,14 +8,14 @@ Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
-    Public Class OleDbException
+    Friend Class OleDbException
         Inherits DbException
         Public Sub New(ByVal message As String, Optional ByVal inner As Exception = Nothing)
             MyBase.New(message, inner)
         End Sub
     End Class
 
-    Public Class OleDbConnection
+    Friend Class OleDbConnection
         Private mConnectionString As String
         Friend Inner As SqliteConnection
 
@@ -36,6 +36,8 @@ Namespace Global.System.Data.OleDb
         Public Sub Open()
             Dim m As Match = Regex.Match(mConnectionString, "Data Source\s*=\s*(""([^""]*)""|([^;]*))", RegexOptions.IgnoreCase)
             Dim path As String = m.Groups(2).Value & m.Groups(3).Value
+            ' Paths the code builds Windows-style ("dir\track2000.mdb") reach SQLite unmapped.
+            If IO.Path.DirectorySeparatorChar = "/"c Then path = path.Replace("\"c, "/"c)
             If Not IO.File.Exists(path) Then Throw New OleDbException("Could not find file '" & path & "'.")
             Try
                 Inner = New SqliteConnection("Data Source=" & path)
@@ -63,7 +65,7 @@ Namespace Global.System.Data.OleDb
         End Property
     End Class
 
-    Public Class OleDbCommand
+    Friend Class OleDbCommand
         Public CommandText As String
         Public Connection As OleDbConnection
 
@@ -145,7 +147,7 @@ Namespace Global.System.Data.OleDb
         End Function
     End Class
 
-    Public Class OleDbDataReader
+    Friend Class OleDbDataReader
         Private mCommand As SqliteCommand
         Private mReader As SqliteDataReader
 
@@ -215,7 +217,7 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
-    Public Class OleDbDataAdapter
+    Friend Class OleDbDataAdapter
         Public SelectCommand As OleDbCommand
         Public ReadOnly TableMappings As New DataTableMappingCollection()
 
