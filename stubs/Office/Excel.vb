@@ -96,6 +96,11 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Sub OnContentChanged()
             RaiseEvent StateChanged()
         End Sub
+
+        ''' <summary>For the host: the Excel window (StandIn.ExcelWindow).</summary>
+        Public Function CreateMainWindow() As Form
+            Return New StandIn.ExcelWindow(Me)
+        End Function
     End Class
 
     Public Class Workbooks

@@ -132,6 +132,11 @@ Namespace Microsoft.Office.Interop.Word
         Friend Sub OnTextChanged()
             RaiseEvent StateChanged()
         End Sub
+
+        ''' <summary>For the host: the Word window (StandIn.WordWindow).</summary>
+        Public Function CreateMainWindow() As Form
+            Return New StandIn.WordWindow(Me)
+        End Function
     End Class
 
     Public Class Documents
