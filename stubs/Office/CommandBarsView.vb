@@ -23,6 +23,7 @@ Namespace StandIn
 
         Private Sub Rebuild()
             mPending = False
+            If IsDisposed Then Return
             SuspendLayout()
             Do While Controls.Count > 0
                 Controls(0).Dispose()

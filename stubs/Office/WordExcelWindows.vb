@@ -8,6 +8,7 @@ Namespace StandIn
         Private ReadOnly mText As New TextBox With {.Multiline = True, .ScrollBars = ScrollBars.Both, .WordWrap = False, .Dock = DockStyle.Fill, .Font = New Font(FontFamily.GenericMonospace, 10)}
         Private ReadOnly mFolderVariable As String
         Private mShowing As Boolean
+        Private mClosing As Boolean
 
         Protected Sub New(ByVal bars As Global.Office.CommandBars, ByVal folderVariable As String)
             mFolderVariable = folderVariable
@@ -48,6 +49,7 @@ Namespace StandIn
 
         ''' <summary>Shows the open files and the active one's text again.</summary>
         Protected Sub ShowState()
+            If mClosing Then Return
             mShowing = True
             mFiles.Items.Clear()
             For i As Integer = 1 To Count()
@@ -62,7 +64,10 @@ Namespace StandIn
         End Sub
 
         Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+            mClosing = True
             If Not QuitApp() Then e.Cancel = True
+            mClosing = Not e.Cancel
+            If e.Cancel Then ShowState()
             MyBase.OnFormClosing(e)
         End Sub
     End Class
