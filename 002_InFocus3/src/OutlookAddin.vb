@@ -48,7 +48,7 @@ Public Class OutlookAddin
     Friend Shared showWordWarning As Boolean
 
     Friend Shared OlUser As CurrentUser
-    Friend Shared OlApp As Application
+    Friend Shared OlApp As IFOutlook.Application
     Friend Shared OlNS As MAPINameSpace
     Friend Shared OlBar As IFOffice.CommandBar
 
@@ -89,7 +89,7 @@ Public Class OutlookAddin
 
 #Region " Constructor "
 
-    Public Sub New(ByVal app As Application)
+    Public Sub New(ByVal app As IFOutlook.Application)
 
         OlApp = app
         OlExplorer = OlApp.ActiveExplorer

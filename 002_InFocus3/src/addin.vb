@@ -69,7 +69,7 @@ Public NotInheritable Class Addin
             'Alter the main FPU to run with .NET
             FixFPU()
             ' Set the application to be single-threaded
-            Thread.CurrentThread.ApartmentState = ApartmentState.STA
+            If Thread.CurrentThread.ApartmentState <> ApartmentState.STA Then Thread.CurrentThread.ApartmentState = ApartmentState.STA
             Debug.AutoFlush = True
 
             ' The steps below must run in this order. Open reads IfDbLoc, CheckLicenses reads

@@ -188,7 +188,7 @@ Namespace IFOutlook
         ''' Close is already the name of the event below, so the method can't share it.
         ''' </summary>
         Sub _Close(ByVal SaveMode As wrpClose)
-            mInspector.Close(CType(SaveMode, Outlook.OlInspectorClose))
+            CType(mInspector, Outlook.Inspector).Close(CType(SaveMode, Outlook.OlInspectorClose))
         End Sub
         Event Close()
         ''' <summary>
