@@ -159,6 +159,7 @@ Namespace StandIn
                 Inspectors.Add(insp)
                 insp.Window = New InspectorWindow(insp)
             End If
+            ActiveInspector = insp
             insp.Window.Show()
             insp.Window.Activate()
         End Sub

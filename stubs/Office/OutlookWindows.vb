@@ -5,7 +5,7 @@ Imports OL = Microsoft.Office.Interop.Outlook
 Namespace StandIn
     Public Class ExplorerWindow
         Inherits Form
-        Private ReadOnly mExplorer As OL.Explorer
+        Private WithEvents mExplorer As OL.Explorer
         Private WithEvents mMailbox As OutlookMailbox
         Private WithEvents mItems As OL.Items
         Private WithEvents mTree As New TreeView With {.Dock = DockStyle.Left, .Width = 220, .HideSelection = False}
@@ -79,7 +79,10 @@ Namespace StandIn
         Private Sub mTree_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles mTree.AfterSelect
             If mFilling OrElse e.Node.Tag Is mExplorer.CurrentFolder Then Return
             mExplorer.CurrentFolder = CType(e.Node.Tag, OL.MAPIFolder)
-            FillList()
+        End Sub
+
+        Private Sub mExplorer_FolderSwitch() Handles mExplorer.FolderSwitch
+            FillTree()
         End Sub
 
         Private Sub FillList() Handles mItems.ItemAdd, mItems.ItemChange, mItems.ItemRemove
