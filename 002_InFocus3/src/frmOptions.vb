@@ -191,7 +191,7 @@ Friend Class frmOptions
         End If
         If Apply Then
             mDirty = False
-            SettingsRefresh()
+            OutlookAddin.SettingsRefresh()
         End If
     End Function
     Private Sub txtReport_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTemplates.TextChanged

@@ -383,6 +383,9 @@ Friend Class MessageBox
     Public Overloads Shared Function Show(ByVal text As String, ByVal buttons As System.Windows.Forms.MessageBoxButtons, ByVal icon As System.Windows.Forms.MessageBoxIcon) As DialogResult
         Return System.Windows.Forms.MessageBox.Show(text, "InFocus", buttons, icon)
     End Function
+    Public Overloads Shared Function Show(ByVal text As String, ByVal caption As String, ByVal buttons As System.Windows.Forms.MessageBoxButtons, ByVal icon As System.Windows.Forms.MessageBoxIcon) As DialogResult
+        Return System.Windows.Forms.MessageBox.Show(text, caption, buttons, icon)
+    End Function
     ''' <summary>
     ''' Shows the message, the failing method and the stack trace on separate lines. ex must
     ''' have been thrown, since TargetSite can be Nothing otherwise and reading Name would then
