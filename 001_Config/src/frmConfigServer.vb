@@ -141,15 +141,15 @@ Public Class frmConfigServer
             Try
                 ' Only creating the parent is guarded. A COMException here usually means the user
                 ' lacks folder creation rights, and nothing has been created yet.
-                oPublicFolder = mMapiFolder.Folders.Add("InFocus", wrpDefaultFolders.olFolderDefault)
+                oPublicFolder = mMapiFolder.Folders.Add("InFocus")
             Catch comEx As COMException
                 MessageBox.Show("Could not create InFocus folder. Error: " & comEx.Message & " Note: this configuration can only be done by someone with suitable Outlook folder creation proviliges.", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End Try
 
-            oPublicMail = oPublicFolder.Folders.Add(mcMailFolderName, wrpDefaultFolders.olFolderInbox)
-            oPublicCal = oPublicFolder.Folders.Add(mcCalendarFolderName, wrpDefaultFolders.olFolderCalendar)
-            oPublicTasks = oPublicFolder.Folders.Add(mcTaskFolderName, wrpDefaultFolders.olFolderTasks)
+            oPublicMail = oPublicFolder.Folders.Add(mcMailFolderName, wrpDefaultFolders.Inbox)
+            oPublicCal = oPublicFolder.Folders.Add(mcCalendarFolderName, wrpDefaultFolders.Calendar)
+            oPublicTasks = oPublicFolder.Folders.Add(mcTaskFolderName, wrpDefaultFolders.Tasks)
         End If
 
         ' Check to see if the database exists or not as well
@@ -281,7 +281,7 @@ Public Class frmConfigServer
         If Not (mContactsFolder Is Nothing) Then
             ' Only a folder whose default item type is contact is shown as the chosen contacts
             ' folder.
-            If mContactsFolder.DefaultItemType = Item.wrpType.olContact Then
+            If mContactsFolder.DefaultItemType = Item.wrpType.Contact Then
                 txtContactsFolder.Text = mContactsFolder.Name
             Else
                 MessageBox.Show("The folder you have selected is not a contacts folder. Please select a valid contacts folder.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -848,7 +848,7 @@ Namespace IFOutlook
 
         Public Function Add(ByVal name As String, Optional ByVal type As wrpDefaultFolders = Nothing) As MAPIFolder
 
-            Return New MAPIFolder(mFolders.Add(name))
+            Return New MAPIFolder(If(type = Nothing, mFolders.Add(name), mFolders.Add(name, type)))
 
         End Function
 
