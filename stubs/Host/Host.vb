@@ -2,8 +2,8 @@
 ' `OfficeHost.exe outlook` starts the application, finds the add-in registered under its ProgId
 ' (HKEY_CLASSES_ROOT\<ProgId>\CLSID, then CLSID\{guid}\InprocServer32 CodeBase and Class), loads it, creates it as
 ' COM does for a .NET class, calls OnConnection and OnStartupComplete, shows the main window and runs; when that window closes it
-' calls OnBeginShutdown and OnDisconnection. `--with-outlook` also starts Outlook (with the add-in) in the same
-' process, beside another application.
+' calls OnBeginShutdown and OnDisconnection. `OfficeHost.exe word|excel [--with-outlook] [files]` does the same for
+' Word or Excel; --with-outlook also starts Outlook in the same process, beside it.
 Imports Microsoft.Win32
 Imports Extensibility
 
@@ -29,14 +29,18 @@ Namespace StandIn
             End If
             Select Case mode
                 Case "outlook"
+                Case "word", "excel"
+                    Dim app As Object = CreateApplication(mode)
+                    apps.Add(New Hosted With {.App = app, .Window = CreateMainWindow(app)})
                 Case Else
-                    Console.Error.WriteLine("usage: OfficeHost.exe outlook")
+                    Console.Error.WriteLine("usage: OfficeHost.exe outlook|word|excel [--with-outlook] [files]")
                     Return 2
             End Select
-            For Each h As Hosted In apps
-                h.Addin = Connect(h.App)
-            Next
+            ' The add-in runs in the application started; an Outlook started beside it stands for the Outlook that
+            ' runs as a program of its own.
             Dim front As Hosted = apps.Last()
+            front.Addin = Connect(front.App)
+            If mode <> "outlook" Then OpenFiles(front.App, args.Skip(1).Where(Function(a) Not a.StartsWith("--")))
             For Each h As Hosted In apps
                 If h IsNot front Then h.Window.Show()
             Next
@@ -58,7 +62,14 @@ Namespace StandIn
                 Dim server As RegistryKey = Registry.ClassesRoot.OpenSubKey("CLSID\" & clsid & "\InprocServer32")
                 ' COM's activation of a .NET class (mscoree): the assembly from CodeBase, an instance of Class. (Mono's
                 ' CreateObject cannot do it: Type.GetTypeFromProgID throws "Unmanaged activation is not supported".)
-                Dim asm As Reflection.Assembly = Reflection.Assembly.LoadFrom(CStr(server.GetValue("CodeBase")))
+                Dim codeBase As String = CStr(server.GetValue("CodeBase"))
+                ' The add-in's own dependencies are taken from beside it, whatever version it asks for.
+                AddHandler AppDomain.CurrentDomain.AssemblyResolve,
+                    Function(sender, e)
+                        Dim dependency As String = IO.Path.Combine(IO.Path.GetDirectoryName(codeBase), New Reflection.AssemblyName(e.Name).Name & ".dll")
+                        Return If(IO.File.Exists(dependency), Reflection.Assembly.LoadFrom(dependency), Nothing)
+                    End Function
+                Dim asm As Reflection.Assembly = Reflection.Assembly.LoadFrom(codeBase)
                 Dim addin As Object = Activator.CreateInstance(asm.GetType(CStr(server.GetValue("Class")), True))
                 Dim entry As New Office.COMAddIn(AddinProgId, addin)
                 app.COMAddIns.Add(entry)

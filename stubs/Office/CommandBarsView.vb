@@ -62,7 +62,7 @@ Namespace StandIn
                     item = menu
                 Else
                     Dim button As Office.CommandBarButton = CType(c, Office.CommandBarButton)
-                    Dim text As String = If(button.Style = Office.MsoButtonStyle.msoButtonIcon, "[" & button.Caption & "]", button.Caption)
+                    Dim text As String = If(button.Style = Office.MsoButtonStyle.msoButtonIcon OrElse button.Caption = "", "[" & If(button.Caption = "", button.TooltipText, button.Caption) & "]", button.Caption)
                     item = New ToolStripButton(text) With {.Checked = (button.State = Office.MsoButtonState.msoButtonDown)}
                     AddHandler item.Click, Sub() button.Execute()
                 End If

@@ -150,11 +150,8 @@ Namespace StandIn
     Friend Class PickFolderDialog
         Inherits Form
         Private ReadOnly mTree As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
-        Friend ReadOnly Property Folder() As OL.MAPIFolder
-            Get
-                Return If(mTree.SelectedNode Is Nothing, Nothing, CType(mTree.SelectedNode.Tag, OL.MAPIFolder))
-            End Get
-        End Property
+        ' The folder chosen, kept as the selection changes: the tree forgets it once the dialog closes.
+        Friend Folder As OL.MAPIFolder
         Friend Sub New()
             Text = "Select Folder"
             Size = New Size(360, 420)
@@ -168,6 +165,7 @@ Namespace StandIn
                                                                      End Sub
             add(mTree.Nodes, OutlookMailbox.Instance.Root)
             mTree.ExpandAll()
+            AddHandler mTree.AfterSelect, Sub(sender, e) Folder = CType(e.Node.Tag, OL.MAPIFolder)
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True, .FlowDirection = FlowDirection.RightToLeft}
             Dim cancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
             Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
