@@ -10,11 +10,14 @@ Namespace Global.System.Runtime.InteropServices
             Dim registered As Boolean = False
             For Each t As Type In ProgIdTypes(assembly)
                 Dim clsid As String = t.GUID.ToString("B").ToUpper()
-                Registry.ClassesRoot.CreateSubKey(ProgIdOf(t) & "\CLSID").SetValue("", clsid)
-                Dim server As RegistryKey = Registry.ClassesRoot.CreateSubKey("CLSID\" & clsid & "\InprocServer32")
-                server.SetValue("Class", t.FullName)
-                server.SetValue("Assembly", assembly.FullName)
-                If (flags And AssemblyRegistrationFlags.SetCodeBase) <> 0 Then server.SetValue("CodeBase", assembly.Location)
+                Using progId As RegistryKey = Registry.ClassesRoot.CreateSubKey(ProgIdOf(t) & "\CLSID")
+                    progId.SetValue("", clsid)
+                End Using
+                Using server As RegistryKey = Registry.ClassesRoot.CreateSubKey("CLSID\" & clsid & "\InprocServer32")
+                    server.SetValue("Class", t.FullName)
+                    server.SetValue("Assembly", assembly.FullName)
+                    If (flags And AssemblyRegistrationFlags.SetCodeBase) <> 0 Then server.SetValue("CodeBase", assembly.Location)
+                End Using
                 registered = True
             Next
             Return registered

@@ -885,7 +885,7 @@ Namespace IFOutlook
                 ' The error is caught here, so a missing folder yields Nothing.
                 Try
                     mapiFolder = mFolders.Item(name)
-                Catch ex As Exception
+                Catch ex As System.Exception
                     mapiFolder = Nothing
                 End Try
 
