@@ -15,11 +15,12 @@ Friend Module TestHost
     Function Answering(ByVal action As Action, ParamArray replies() As Action(Of Form)) As List(Of String)
         Dim seen As New List(Of String)
         Dim pending As New Queue(Of Action(Of Form))(replies)
-        Dim open As New HashSet(Of Form)
+        ' Windows already open belong to an outer call.
+        Dim open As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
-                    open.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible)
+                    open.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible AndAlso Not f.Modal)
                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                         If f.Modal AndAlso f.Visible AndAlso open.Add(f) Then
                             Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -88,5 +89,44 @@ Friend Module TestHost
         addin.OnConnection(app, ext_ConnectMode.ext_cm_Startup, Nothing, custom)
         Answering(Sub() addin.OnStartupComplete(custom), replies)
         Return app
+    End Function
+End Module
+
+' What the tests set up: an installation configured by C1 and C2, and Outlook running with the add-in.
+Friend Module Setup
+    ''' <summary>Installs, runs the server setup on the mailbox and a new database directory, and the client setup
+    ''' is then not needed (the server setup stores the user's settings too). Returns the database path.</summary>
+    Function Configured() As String
+        Install()
+        Dim dbDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        ServerSetup("Personal Folders", "Contacts", dbDir, Reply(DialogResult.Yes))
+        Dim path As String = IO.Path.Combine(dbDir, "track2000.mdb")
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Dynamic Solutions\InFocus").SetValue("Database", path)
+        Return path
+    End Function
+
+    ''' <summary>Moves the trial's start, as if the setup had run on that day.</summary>
+    Sub SetTrialStart(ByVal path As String, ByVal day As Date)
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & path)
+            conn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("UPDATE setupdata SET storeid = @start WHERE folder = 'notes'", conn)
+                cmd.Parameters.AddWithValue("@start", InFocus3.Encryption.EncodeDate(day))
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>Ends a running Outlook as its user does, closing its windows.</summary>
+    Sub QuitOutlook(ByVal app As Microsoft.Office.Interop.Outlook.Application)
+        app.Quit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The InFocus bar the add-in put in the explorer, or Nothing.</summary>
+    Function InFocusBar(ByVal app As Microsoft.Office.Interop.Outlook.Application) As Office.CommandBar
+        For Each bar As Office.CommandBar In app.ActiveExplorer().CommandBars
+            If bar.Name = "InFocus" Then Return bar
+        Next
+        Return Nothing
     End Function
 End Module
