@@ -109,8 +109,9 @@ Friend Module Setup
     Sub SetTrialStart(ByVal path As String, ByVal day As Date)
         Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & path)
             conn.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand("UPDATE setupdata SET storeid = @start WHERE folder = 'notes'", conn)
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("UPDATE setupdata SET storeid = @start WHERE folder = @folder", conn)
                 cmd.Parameters.AddWithValue("@start", InFocus3.Encryption.EncodeDate(day))
+                cmd.Parameters.AddWithValue("@folder", "notes")
                 cmd.ExecuteNonQuery()
             End Using
         End Using
