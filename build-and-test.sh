@@ -7,7 +7,7 @@ runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tool
 scratch=$(mktemp -d)
 trap 'rm -rf "$scratch"' EXIT
 # The tests keep their settings, mailbox and documents apart from a real installation's.
-export HOME="$scratch" MONO_IOMAP=all MONO_REGISTRY_PATH="$scratch/registry" OUTLOOK_STANDIN_MAILBOX="$scratch/mailbox.xml" \
+export HOME="$scratch" TMPDIR="$scratch" MONO_IOMAP=all MONO_REGISTRY_PATH="$scratch/registry" OUTLOOK_STANDIN_MAILBOX="$scratch/mailbox.xml" \
   WORD_STANDIN_DOCS="$scratch/docs" EXCEL_STANDIN_DOCS="$scratch/docs" PATH="$PWD/stubs/Explorer/bin/Debug/net48:$PATH"
 xvfb-run -a mono "$runner" tests/InFocus.Tests/bin/Debug/net48/InFocus.Tests.dll -noshadow -parallel none | tee "$scratch/out"
 grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*' "$scratch/out" | tail -1 |
