@@ -86,7 +86,7 @@ Partial Friend Class frmMailTrackForm
             Dim rr As IFOutlook.Recipients
             Dim r As IFOutlook.Recipient
             rr = mMail.Recipients
-            r = rr.Item(0)
+            r = rr.Item(1)
             If r.Address <> "" Then
                 CurrEmail = r.Address.ToLower
             ElseIf mMail._To <> "" Then
