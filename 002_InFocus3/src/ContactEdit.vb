@@ -78,7 +78,16 @@ Friend Class ContactEdit : Inherits ItemBase
     End Sub
 
     Private Sub UpdateContacts(ByRef newCompany As String)
-
+        Dim contacts As IFOutlook.Items = OutlookAddin.OlContactsFolder.Items
+        For i As Integer = 1 To contacts.Count
+            Dim item As IFOutlook.Item = contacts(i)
+            If item.ObjectClass = wrpObjectClass.Contact AndAlso CType(item, Contact).CompanyName = mOldCompany Then
+                CType(item, Contact).CompanyName = newCompany
+                item.Save()
+            End If
+            ComObject.ComRelease(item, False)
+        Next
+        ComObject.ComRelease(contacts, True)
     End Sub
 
     Private Sub MakeControl()

@@ -2,6 +2,16 @@ Imports OL = Microsoft.Office.Interop.Outlook
 
 ' Tracking mail, appointments and tasks from their windows (O7, O8, O9), the warnings (O11) and the cleanup (O13).
 Public Class TrackingTests
+    Implements IDisposable
+    Private ReadOnly mContacts As New List(Of OL.ContactItem)
+
+    ' The contacts go, so that other tests see the contacts folder as they left it.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each c As OL.ContactItem In mContacts
+            c.Delete()
+        Next
+    End Sub
+
     Private Shared Function Folder(ByVal app As OL.Application, ByVal kind As OL.OlDefaultFolders) As OL.MAPIFolder
         Return app.GetNamespace("MAPI").GetDefaultFolder(kind)
     End Function
@@ -37,12 +47,13 @@ Public Class TrackingTests
         Return app.GetNamespace("MAPI").Folders.Item(1).Folders.Item("InFocus").Folders.Item(name)
     End Function
 
-    Private Shared Function AddContact(ByVal app As OL.Application, ByVal name As String, ByVal email As String, ByVal company As String) As OL.ContactItem
+    Private Function AddContact(ByVal app As OL.Application, ByVal name As String, ByVal email As String, ByVal company As String) As OL.ContactItem
         Dim contact As OL.ContactItem = CType(app.CreateItem(OL.OlItemType.olContactItem), OL.ContactItem)
         contact.FullName = name
         contact.Email1Address = email
         contact.CompanyName = company
         contact.Save()
+        mContacts.Add(contact)
         Return contact
     End Function
 
