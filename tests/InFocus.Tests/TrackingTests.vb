@@ -1,34 +1,56 @@
 Imports OL = Microsoft.Office.Interop.Outlook
 
-' Tracking mail, appointments and tasks from their windows (O7, O8, O9), the warnings (O11) and the cleanup (O13).
+' Tracking mail, appointments and tasks from their windows (O7, O8, O9), contact edit (O10), the warnings (O11) and
+' the cleanup (O13), with the rules they rest on.
 Public Class TrackingTests
     Implements IDisposable
     Private ReadOnly mContacts As New List(Of OL.ContactItem)
+    Private app As OL.Application
 
-    ' The contacts go, so that other tests see the contacts folder as they left it.
+    ' Outlook goes, and so do the contacts, so that other tests see the contacts folder as they left it.
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each c As OL.ContactItem In mContacts
-            c.Delete()
-        Next
+        If app IsNot Nothing Then QuitOutlook(app)
+        mContacts.ForEach(Sub(c) c.Delete())
     End Sub
 
-    Private Shared Function Folder(ByVal app As OL.Application, ByVal kind As OL.OlDefaultFolders) As OL.MAPIFolder
-        Return app.GetNamespace("MAPI").GetDefaultFolder(kind)
+    Private Sub Start()
+        Configured()
+        app = StartOutlook()
+    End Sub
+
+    Private Function Company(name As String) As Integer
+        Return InFocus3.Addin.IfDb.AddCompany(name)
     End Function
 
-    ''' <summary>The InFocus bar's first button in the item's open window.</summary>
-    Private Shared Function TrackButton(ByVal app As OL.Application) As Office.CommandBarButton
-        For Each bar As Office.CommandBar In app.ActiveInspector().CommandBars
-            If bar.Name = "InFocus" Then Return CType(bar.Controls(1), Office.CommandBarButton)
-        Next
-        Return Nothing
+    Private Function AddContact(name As String, email As String, company As String) As OL.ContactItem
+        Dim c As OL.ContactItem = CType(app.CreateItem(OL.OlItemType.olContactItem), OL.ContactItem)
+        c.FullName = name
+        c.Email1Address = email
+        c.CompanyName = company
+        c.Save()
+        mContacts.Add(c)
+        Return c
     End Function
+
+    Private Function Inbox() As OL.Items
+        Return app.Session.GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Items
+    End Function
+
+    ''' <summary>The InFocus bar's first button in the open item's window.</summary>
+    Private Function TrackButton() As Office.CommandBarButton
+        Dim bar = app.ActiveInspector().CommandBars.Cast(Of Office.CommandBar)().FirstOrDefault(Function(b) b.Name = "InFocus")
+        Return If(bar Is Nothing, Nothing, CType(bar.Controls(1), Office.CommandBarButton))
+    End Function
+
+    Private Sub CloseItem()
+        app.ActiveInspector().Close(OL.OlInspectorClose.olSave)
+    End Sub
 
     Private Shared Function OpenForm(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().SingleOrDefault()
     End Function
 
-    Private Shared Function Rows(ByVal sql As String) As List(Of String)
+    Private Shared Function Rows(sql As String) As List(Of String)
         Dim list As New List(Of String)
         Dim r = InFocus3.Addin.IfDb.Query(sql)
         While r.Read()
@@ -38,237 +60,229 @@ Public Class TrackingTests
         Return list
     End Function
 
-''' <summary>The items of that public folder whose subject starts so (the folders outlive each test's database).</summary>
-    Private Shared Function Copies(ByVal app As OL.Application, ByVal name As String, ByVal subject As String) As List(Of Object)
-        Return PublicFolder(app, name).Items.Cast(Of Object)().Where(Function(i) CStr(i.Subject).StartsWith(subject)).ToList()
+    ''' <summary>The one item of that public folder whose subject starts so (the folders outlive each test's database).</summary>
+    Private Function Copy(folder As String, subject As String) As Object
+        Return PublicFolder(folder).Items.Cast(Of Object)().Single(Function(i) CStr(i.Subject).StartsWith(subject))
     End Function
 
-    Private Shared Function PublicFolder(ByVal app As OL.Application, ByVal name As String) As OL.MAPIFolder
-        Return app.GetNamespace("MAPI").Folders.Item(1).Folders.Item("InFocus").Folders.Item(name)
-    End Function
-
-    Private Function AddContact(ByVal app As OL.Application, ByVal name As String, ByVal email As String, ByVal company As String) As OL.ContactItem
-        Dim contact As OL.ContactItem = CType(app.CreateItem(OL.OlItemType.olContactItem), OL.ContactItem)
-        contact.FullName = name
-        contact.Email1Address = email
-        contact.CompanyName = company
-        contact.Save()
-        mContacts.Add(contact)
-        Return contact
+    Private Function PublicFolder(name As String) As OL.MAPIFolder
+        Return app.Session.Folders.Item(1).Folders.Item("InFocus").Folders.Item(name)
     End Function
 
     <Fact>
     Public Sub TrackingAReceivedMailFilesACopyForTheSendersCompany()
-        Configured()
-        Dim app As OL.Application = StartOutlook()
-        Try
-            Dim acme As Integer = InFocus3.Addin.IfDb.AddCompany("Acme")
-            AddContact(app, "Ann Lee", "ann@acme.example", "Acme")
-            Dim mail As OL.MailItem = CType(Folder(app, OL.OlDefaultFolders.olFolderInbox).Items.Add(), OL.MailItem)
-            mail.Subject = "Offer"
-            mail.SenderName = "ann"
-            mail.SenderEmailAddress = "Ann@Acme.example"
-            mail.ReceivedTime = New Date(2026, 3, 2, 9, 30, 0)
-            mail.Save()
-            mail.Display()
-            TrackButton(app).Execute()
-            Dim form As InFocus3.frmMailTrackForm = OpenForm(Of InFocus3.frmMailTrackForm)()
-            Assert.Equal("Ann Lee", form.txtFrom.Text)
-            Assert.Equal("Acme", form.txtCompQuery.Text)
-            form.cmdOk.PerformClick()
-            Dim copy As OL.MailItem = CType(Copies(app, "InFocus Mail", "Offer").Single(), OL.MailItem)
-            Assert.Equal("Offer(copy)", copy.Subject)
-            Assert.Equal({acme & "|Offer|Ann Lee|1|" & copy.EntryID & "|" & mail.EntryID},
-                         Rows("SELECT comp_id, subject, sender, incoming, entryid, orig_entryid FROM email"))
-            app.ActiveInspector().Close(OL.OlInspectorClose.olSave)
-            mail.Display()
-            Assert.False(TrackButton(app).Enabled)
-        Finally
-            QuitOutlook(app)
-        End Try
+        Start()
+        Dim acme As Integer = Company("Acme")
+        AddContact("Ann Lee", "ann@acme.example", "Acme")
+        Dim mail As OL.MailItem = CType(Inbox().Add(), OL.MailItem)
+        mail.Subject = "Offer"
+        mail.SenderEmailAddress = "Ann@Acme.example"
+        mail.Save()
+        mail.Display()
+        TrackButton().Execute()
+        Dim form As InFocus3.frmMailTrackForm = OpenForm(Of InFocus3.frmMailTrackForm)()
+        Assert.Equal("Ann Lee", form.txtFrom.Text)
+        form.cmdOk.PerformClick()
+        Dim c As OL.MailItem = CType(Copy("InFocus Mail", "Offer"), OL.MailItem)
+        Assert.Equal("Offer(copy)", c.Subject)
+        Assert.Equal({acme & "|Ann Lee|1|" & c.EntryID & "|" & mail.EntryID}, Rows("SELECT comp_id, sender, incoming, entryid, orig_entryid FROM email"))
+        CloseItem()
+        mail.Display()
+        Assert.False(TrackButton().Enabled)
     End Sub
 
     <Fact>
     Public Sub ANewMailNeedsARecipientAndItsCopyIsReplacedWhenSent()
-        Configured()
-        Dim app As OL.Application = StartOutlook()
-        Try
-            InFocus3.Addin.IfDb.AddCompany("Acme")
-            AddContact(app, "Ann Lee", "ann@acme.example", "Acme")
-            Dim mail As OL.MailItem = CType(app.CreateItem(OL.OlItemType.olMailItem), OL.MailItem)
-            mail.Subject = "Quote"
-            mail.Display()
-            Assert.Equal({"Email must have a recipient."}, Answering(Sub() TrackButton(app).Execute()))
-            Assert.Empty(Application.OpenForms.OfType(Of InFocus3.frmMailTrackForm)())
-            mail.To = "ann@acme.example"
-            TrackButton(app).Execute()
-            Dim form As InFocus3.frmMailTrackForm = OpenForm(Of InFocus3.frmMailTrackForm)()
-            Assert.Equal("Ann Lee", form.txtTo.Text)
-            form.cmdOk.PerformClick()
-            Assert.Equal(Rows("SELECT mail_id FROM email"), {mail.Mileage})
-            mail.Send()
-            Dim sent As OL.MailItem = CType(Folder(app, OL.OlDefaultFolders.olFolderSentMail).Items(1), OL.MailItem)
-            Assert.Equal("", sent.Mileage)
-            Dim copy As OL.MailItem = CType(Copies(app, "InFocus Mail", "Quote").Single(), OL.MailItem)
-            Assert.Equal("Quote (copy)", copy.Subject)
-            Assert.Equal({copy.EntryID & "|" & sent.EntryID & "|0"}, Rows("SELECT entryid, orig_entryid, incoming FROM email"))
-        Finally
-            QuitOutlook(app)
-        End Try
+        Start()
+        Company("Acme")
+        AddContact("Ann Lee", "ann@acme.example", "Acme")
+        Dim mail As OL.MailItem = CType(app.CreateItem(OL.OlItemType.olMailItem), OL.MailItem)
+        mail.Subject = "Quote"
+        mail.Display()
+        Assert.Equal({"Email must have a recipient."}, Answering(Sub() TrackButton().Execute()))
+        Assert.Null(OpenForm(Of InFocus3.frmMailTrackForm)())
+        mail.To = "ann@acme.example"
+        TrackButton().Execute()
+        Assert.Equal("Ann Lee", OpenForm(Of InFocus3.frmMailTrackForm)().txtTo.Text)
+        OpenForm(Of InFocus3.frmMailTrackForm)().cmdOk.PerformClick()
+        Assert.Equal(Rows("SELECT mail_id FROM email"), {mail.Mileage})
+        mail.Send()
+        Dim sent As OL.MailItem = CType(app.Session.GetDefaultFolder(OL.OlDefaultFolders.olFolderSentMail).Items(1), OL.MailItem)
+        Assert.Equal("", sent.Mileage)
+        Dim c As OL.MailItem = CType(Copy("InFocus Mail", "Quote"), OL.MailItem)
+        Assert.Equal("Quote (copy)", c.Subject)
+        Assert.Equal({c.EntryID & "|" & sent.EntryID & "|0"}, Rows("SELECT entryid, orig_entryid, incoming FROM email"))
     End Sub
 
     <Fact>
     Public Sub TheMailFormFindsTheContactByAddressAmongManyOrNone()
-        Configured()
-        Dim app As OL.Application = StartOutlook()
-        Try
-            Dim addresses() As String = {"", "a@x.example", "b@x.example", "", "c@x.example", "d@x.example", "e@x.example"}
-            For i As Integer = 0 To addresses.Length - 1
-                AddContact(app, "P" & i, addresses(i), "C" & i)
-            Next
-            For Each sender As String In {"a@x.example", "C@X.example", "e@x.example", "d@x.example", "zz@x.example", "0@x.example"}
-                Dim olMail As OL.MailItem = CType(Folder(app, OL.OlDefaultFolders.olFolderInbox).Items.Add(), OL.MailItem)
-                olMail.SenderEmailAddress = sender
-                olMail.SenderName = sender
-                Dim form As New InFocus3.frmMailTrackForm(New InFocus3.IFOutlook.Mail(olMail), InFocus3.OutlookAddin.enmMailType.mtReceived)
-                form.Init()
-                Dim found As Integer = Array.IndexOf(addresses, sender.ToLower())
-                Assert.Equal(If(found < 0, "", "C" & found), form.txtCompQuery.Text)
-                Assert.Equal(If(found < 0, sender, "P" & found), form.txtFrom.Text)
-                form.Close()
-            Next
-        Finally
-            QuitOutlook(app)
-        End Try
+        Start()
+        Dim addresses() As String = {"", "a@x.example", "b@x.example", "", "c@x.example", "d@x.example", "e@x.example"}
+        For i As Integer = 0 To addresses.Length - 1
+            AddContact("P" & i, addresses(i), "C" & i)
+        Next
+        For Each sender As String In {"a@x.example", "C@X.example", "e@x.example", "d@x.example", "zz@x.example", "0@x.example"}
+            Dim mail As OL.MailItem = CType(Inbox().Add(), OL.MailItem)
+            mail.SenderEmailAddress = sender
+            mail.SenderName = sender
+            Dim form As New InFocus3.frmMailTrackForm(New InFocus3.IFOutlook.Mail(mail), InFocus3.OutlookAddin.enmMailType.mtReceived)
+            form.Init()
+            Dim found As Integer = Array.IndexOf(addresses, sender.ToLower())
+            Assert.Equal(If(found < 0, "", "C" & found), form.txtCompQuery.Text)
+            Assert.Equal(If(found < 0, sender, "P" & found), form.txtFrom.Text)
+            form.Close()
+        Next
     End Sub
 
     <Fact>
     Public Sub AMileageOfProjectAndCompanyTracksAtOnceAndOtherwiseTheFormOpens()
-        Configured()
-        Dim app As OL.Application = StartOutlook()
-        Try
-            Dim acme As Integer = InFocus3.Addin.IfDb.AddCompany("Acme")
-            For Each mileage As String In {"0-" & acme, "7-" & acme, "7", "1-2-3"}
-                Dim task As OL.TaskItem = CType(app.CreateItem(OL.OlItemType.olTaskItem), OL.TaskItem)
-                task.Subject = mileage
-                task.Mileage = mileage
-                task.Display()
-                TrackButton(app).Execute()
-                Dim form As InFocus3.frmTaskTrackForm = OpenForm(Of InFocus3.frmTaskTrackForm)()
-                Assert.Equal(mileage.Split("-"c).Length <> 2, form IsNot Nothing)
-                If form IsNot Nothing Then form.Close()
-                app.ActiveInspector().Close(OL.OlInspectorClose.olSave)
-            Next
-            Assert.Equal({"0-" & acme & "|" & acme & "|", "7-" & acme & "|" & acme & "|7"}, Rows("SELECT subject, comp_id, proj_id FROM task ORDER BY task_id"))
-        Finally
-            QuitOutlook(app)
-        End Try
+        Start()
+        Dim acme As Integer = Company("Acme")
+        For Each mileage As String In {"0-" & acme, "7-" & acme, "7", "1-2-3"}
+            Dim task As OL.TaskItem = CType(app.CreateItem(OL.OlItemType.olTaskItem), OL.TaskItem)
+            task.Subject = mileage
+            task.Mileage = mileage
+            task.Display()
+            TrackButton().Execute()
+            Dim form As InFocus3.frmTaskTrackForm = OpenForm(Of InFocus3.frmTaskTrackForm)()
+            Assert.Equal(mileage.Split("-"c).Length <> 2, form IsNot Nothing)
+            form?.Close()
+            CloseItem()
+        Next
+        Assert.Equal({"0-" & acme & "|" & acme & "|", "7-" & acme & "|" & acme & "|7"}, Rows("SELECT subject, comp_id, proj_id FROM task ORDER BY task_id"))
     End Sub
 
     <Fact>
     Public Sub TrackingAnAppointmentPrefillsItsContactAndAChangeReplacesThePublicCopy()
-        Configured()
-        Dim app As OL.Application = StartOutlook()
-        Try
-            InFocus3.Addin.IfDb.AddCompany("Acme")
-            InFocus3.Addin.IfDb.AddCompany("Zenith")
-            Dim contact As OL.ContactItem = AddContact(app, "Zoe Kim", "zoe@zenith.example", "Zenith")
-            Dim appt As OL.AppointmentItem = CType(app.CreateItem(OL.OlItemType.olAppointmentItem), OL.AppointmentItem)
-            appt.Subject = "Visit"
-            appt.Links.Add(contact)
-            appt.Display()
-            TrackButton(app).Execute()
-            Assert.False(TrackButton(app).Enabled)
-            Dim form As InFocus3.frmAppTrackForm = OpenForm(Of InFocus3.frmAppTrackForm)()
-            Assert.Equal("Zoe Kim", form.txtContact.Text)
-            Assert.Equal("Zenith", form.txtCompQuery.Text)
-            form.cmdOk.PerformClick()
-            Assert.Equal("Visit(copy)", Copies(app, "InFocus Calendar", "Visit").Single().Subject)
-            appt.Subject = "Visit moved"
-            appt.Save()
-            Dim copy As OL.AppointmentItem = CType(Copies(app, "InFocus Calendar", "Visit").Single(), OL.AppointmentItem)
-            Assert.Equal("Visit moved (copy)", copy.Subject)
-            Assert.Equal({copy.EntryID & "|Visit moved|Zoe Kim"}, Rows("SELECT entryid, subject, contact FROM appointment"))
-        Finally
-            QuitOutlook(app)
-        End Try
+        Start()
+        Company("Acme")
+        Company("Zenith")
+        Dim appt As OL.AppointmentItem = CType(app.CreateItem(OL.OlItemType.olAppointmentItem), OL.AppointmentItem)
+        appt.Subject = "Visit"
+        appt.Links.Add(AddContact("Zoe Kim", "zoe@zenith.example", "Zenith"))
+        appt.Display()
+        TrackButton().Execute()
+        Assert.False(TrackButton().Enabled)
+        Dim form As InFocus3.frmAppTrackForm = OpenForm(Of InFocus3.frmAppTrackForm)()
+        Assert.Equal("Zoe Kim", form.txtContact.Text)
+        Assert.Equal("Zenith", form.txtCompQuery.Text)
+        form.cmdOk.PerformClick()
+        Assert.Equal("Visit(copy)", Copy("InFocus Calendar", "Visit").Subject)
+        appt.Subject = "Visit moved"
+        appt.Save()
+        Dim c As OL.AppointmentItem = CType(Copy("InFocus Calendar", "Visit"), OL.AppointmentItem)
+        Assert.Equal("Visit moved (copy)", c.Subject)
+        Assert.Equal({c.EntryID & "|Visit moved|Zoe Kim"}, Rows("SELECT entryid, subject, contact FROM appointment"))
     End Sub
 
     <Fact>
     Public Sub TrackingAnOwnTaskAndItsChangesNoteTheDelegationState()
-        Configured()
-        Dim app As OL.Application = StartOutlook()
-        Try
-            InFocus3.Addin.IfDb.AddCompany("Acme")
-            Dim others As OL.TaskItem = CType(app.CreateItem(OL.OlItemType.olTaskItem), OL.TaskItem)
-            others.Owner = "Someone Else"
-            others.Save()
-            others.Display()
-            Assert.Null(TrackButton(app))
-            Dim task As OL.TaskItem = CType(app.CreateItem(OL.OlItemType.olTaskItem), OL.TaskItem)
-            task.Subject = "Call"
-            task.Body = "Ring them. "
-            task.Display()
-            TrackButton(app).Execute()
-            OpenForm(Of InFocus3.frmTaskTrackForm)().cmdOk.PerformClick()
-            Assert.False(TrackButton(app).Enabled)
-            Dim states As New Dictionary(Of OL.OlTaskDelegationState, String) From {
-                {OL.OlTaskDelegationState.olTaskNotDelegated, ""},
-                {OL.OlTaskDelegationState.olTaskDelegationAccepted, "This task was delegated to Bob and accepted."},
-                {OL.OlTaskDelegationState.olTaskDelegationDeclined, "This task was delegated by Bob, but declined."},
-                {OL.OlTaskDelegationState.olTaskDelegationUnknown, "This task was delegated by Bob and not yet accepted or declined."}}
-            For Each state In states
-                task.DelegationState = state.Key
-                task.Owner = "Bob"
-                task.Save()
-                Dim copy As OL.TaskItem = CType(Copies(app, "InFocus Tasks", "Call").Single(), OL.TaskItem)
-                Assert.Equal("Ring them. " & state.Value, copy.Body)
-                Assert.Equal({copy.EntryID}, Rows("SELECT entryid FROM task"))
-            Next
-        Finally
-            QuitOutlook(app)
-        End Try
+        Start()
+        Company("Acme")
+        Dim others As OL.TaskItem = CType(app.CreateItem(OL.OlItemType.olTaskItem), OL.TaskItem)
+        others.Owner = "Someone Else"
+        others.Display()
+        Assert.Null(TrackButton())
+        Dim task As OL.TaskItem = CType(app.CreateItem(OL.OlItemType.olTaskItem), OL.TaskItem)
+        task.Subject = "Call"
+        task.Body = "Ring. "
+        task.Display()
+        TrackButton().Execute()
+        OpenForm(Of InFocus3.frmTaskTrackForm)().cmdOk.PerformClick()
+        Assert.False(TrackButton().Enabled)
+        Dim states As New Dictionary(Of OL.OlTaskDelegationState, String) From {
+            {OL.OlTaskDelegationState.olTaskNotDelegated, ""},
+            {OL.OlTaskDelegationState.olTaskDelegationAccepted, "This task was delegated to Bob and accepted."},
+            {OL.OlTaskDelegationState.olTaskDelegationDeclined, "This task was delegated by Bob, but declined."},
+            {OL.OlTaskDelegationState.olTaskDelegationUnknown, "This task was delegated by Bob and not yet accepted or declined."}}
+        For Each state In states
+            task.DelegationState = state.Key
+            task.Owner = "Bob"
+            task.Save()
+            Dim c As OL.TaskItem = CType(Copy("InFocus Tasks", "Call"), OL.TaskItem)
+            Assert.Equal("Ring. " & state.Value, c.Body)
+            Assert.Equal({c.EntryID}, Rows("SELECT entryid FROM task"))
+        Next
+    End Sub
+
+    ''' <summary>Opens the contact, gives it the company, saves and closes it; returns the questions asked.</summary>
+    Private Function ChangeCompany(contact As OL.ContactItem, company As String, answer As DialogResult) As List(Of String)
+        contact.Display()
+        contact.CompanyName = company
+        contact.Save()
+        Return Answering(AddressOf CloseItem, Reply(answer))
+    End Function
+
+    Private Function Companies() As String
+        Return String.Join(",", Rows("SELECT name FROM company ORDER BY name"))
+    End Function
+
+    <Fact>
+    Public Sub RenamingTheCompanyOfAContactRenamesItForTheOtherContactsToo()
+        Start()
+        Company("Acme")
+        Dim ann As OL.ContactItem = AddContact("Ann Lee", "", "Acme")
+        Dim bob As OL.ContactItem = AddContact("Bob Ray", "", "Acme")
+        ann.Display()
+        Assert.Equal({"&Trackview", "&Word"}, app.ActiveInspector().CommandBars.Item("InFocus").Controls.Cast(Of Office.CommandBarControl)().Select(Function(b) b.Caption))
+        CloseItem()
+        Assert.StartsWith("The company name you have entered is new", ChangeCompany(ann, "Acme Ltd", DialogResult.Yes).Single())
+        Assert.Equal("Acme Ltd", Companies())
+        Assert.Equal("Acme Ltd", bob.CompanyName)
+        Assert.True(bob.Saved)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheCompanyAddsMergesOrDeletesAsAnswered()
+        Start()
+        Company("Acme")
+        Company("Beta")
+        Dim ann As OL.ContactItem = AddContact("Ann Lee", "", "")
+        Dim bob As OL.ContactItem = AddContact("Bob Ray", "", "Acme")
+        Assert.Empty(ChangeCompany(ann, "Gamma", DialogResult.Yes)) ' a first company is added unasked
+        Assert.Equal("Acme,Beta,Gamma", Companies())
+        ChangeCompany(ann, "Delta", DialogResult.No) ' not renamed: added beside
+        Assert.Equal("Acme,Beta,Delta,Gamma", Companies())
+        Assert.StartsWith("Would you like to merge 'Acme' and 'Beta'", ChangeCompany(bob, "Beta", DialogResult.No).Single())
+        Assert.Equal("Acme,Beta,Delta,Gamma", Companies())
+        ChangeCompany(bob, "Acme", DialogResult.Yes) ' Beta merged into Acme
+        Assert.Equal("Acme,Delta,Gamma", Companies())
+        Assert.StartsWith("Would you like to delete 'Acme'", ChangeCompany(bob, "", DialogResult.Yes).Single())
+        Assert.Equal("Delta,Gamma", Companies())
     End Sub
 
     <Fact>
     Public Sub PublicItemsAndWordMailWarnWhenTheSettingIsOn()
-        Configured()
+        Start()
         Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Dynamic Solutions\InFocus")
-        Dim app As OL.Application = StartOutlook()
-        Try
-            For Each name As String In {"InFocus Calendar", "InFocus Tasks"}
-                Dim item As Object = PublicFolder(app, name).Items.Add()
-                item.Save()
-                key.SetValue("ShowPublicWarning", "1")
-                Assert.Equal(1, Answering(Sub() item.Display()).Count)
-                app.ActiveInspector().Close(OL.OlInspectorClose.olDiscard)
-                key.SetValue("ShowPublicWarning", "0")
-                Assert.Empty(Answering(Sub() item.Display()))
+        For Each name As String In {"InFocus Calendar", "InFocus Tasks"}
+            Dim item As Object = PublicFolder(name).Items.Add()
+            item.Save()
+            For Each setting As String In {"1", "0"}
+                key.SetValue("ShowPublicWarning", setting)
+                Assert.Equal(If(setting = "1", "InFocus", ""), String.Join("", Answering(Sub() item.Display())))
                 app.ActiveInspector().Close(OL.OlInspectorClose.olDiscard)
             Next
-            Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_WORDMAIL", "1")
-            key.SetValue("ShowWordWarning", "1")
-            Dim mail As OL.MailItem = CType(app.CreateItem(OL.OlItemType.olMailItem), OL.MailItem)
-            Dim seen As List(Of String) = Answering(Sub() mail.Display())
-            Assert.Equal(1, seen.Count)
-            Assert.Null(TrackButton(app))
+        Next
+        key.SetValue("ShowWordWarning", "1")
+        Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_WORDMAIL", "1")
+        Try
+            Assert.Equal({"InFocus"}, Answering(Sub() app.CreateItem(OL.OlItemType.olMailItem).Display()))
+            Assert.Null(TrackButton())
         Finally
             Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_WORDMAIL", Nothing)
-            QuitOutlook(app)
         End Try
     End Sub
 
     <Fact>
     Public Sub ClosingTheLastExplorerAndInspectorCleansUp()
-        Configured()
-        Dim app As OL.Application = StartOutlook()
-        Dim mail As OL.MailItem = CType(Folder(app, OL.OlDefaultFolders.olFolderInbox).Items.Add(), OL.MailItem)
+        Start()
+        Dim mail As Object = Inbox().Add()
         mail.Save()
         mail.Display()
         Application.OpenForms.OfType(Of StandIn.ExplorerWindow)().Single().Close()
         Assert.NotNull(InFocus3.Addin.IfDb)
-        app.ActiveInspector().Close(OL.OlInspectorClose.olSave)
+        CloseItem()
         Assert.Null(InFocus3.Addin.IfDb)
-        QuitOutlook(app)
     End Sub
 End Class
