@@ -17,9 +17,12 @@ Friend Module TestHost
         Dim pending As New Queue(Of Action(Of Form))(replies)
         ' Windows already open belong to an outer call.
         Dim open As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        mDepth += 1
+        Dim depth As Integer = mDepth
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
+                    If depth <> mDepth Then Return ' an inner call answers meanwhile
                     open.RemoveWhere(Function(f) f.IsDisposed OrElse Not f.Visible AndAlso Not f.Modal)
                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                         If f.Modal AndAlso f.Visible AndAlso open.Add(f) Then
@@ -31,10 +34,15 @@ Friend Module TestHost
                     Next
                 End Sub
             timer.Start()
-            action()
+            Try
+                action()
+            Finally
+                mDepth -= 1
+            End Try
         End Using
         Return seen
     End Function
+    Private mDepth As Integer
 
     ''' <summary>Picks the named folder in Outlook's folder picker and presses OK.</summary>
     Function PickFolder(ByVal name As String) As Action(Of Form)
