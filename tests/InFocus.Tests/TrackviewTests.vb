@@ -52,6 +52,30 @@ Public Class TrackviewTests
                   End Sub)
     End Sub
 
+    ''' <summary>Puts a program of this name first on PATH (or names it in the variable) that writes its arguments
+    ''' to the file returned.</summary>
+    Private Shared Function FakeProgram(ByVal name As String, Optional ByVal variable As String = Nothing) As String
+        Dim dir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim script As String = IO.Path.Combine(dir, name)
+        IO.File.WriteAllText(script, "#!/bin/sh" & vbLf & "printf '%s' ""$*"" > """ & script & ".args""" & vbLf)
+        Shell("chmod +x " & script, AppWinStyle.Hide, True)
+        If variable Is Nothing Then
+            Environment.SetEnvironmentVariable("PATH", dir & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Else
+            Environment.SetEnvironmentVariable(variable, script)
+        End If
+        Return script & ".args"
+    End Function
+
+    ''' <summary>What the program started by the add-in was given (waits for it a while).</summary>
+    Private Shared Function ArgsOf(ByVal record As String) As String
+        For i As Integer = 1 To 100
+            If IO.File.Exists(record) Then Return IO.File.ReadAllText(record)
+            Threading.Thread.Sleep(100)
+        Next
+        Return Nothing
+    End Function
+
     Private Shared Function OpenTrackview(ByVal app As OL.Application) As frmTrackView
         CType(InFocusBar(app).Controls(1), Office.CommandBarButton).Execute()
         Return OutlookAddin.trackView
@@ -96,6 +120,64 @@ Public Class TrackviewTests
                          Answering(Sub() view.mniDelete.PerformClick(), Reply(DialogResult.Yes)))
             Assert.Equal({file, "Send offer"}, Titles(view))
             Assert.Equal(0, CInt(Addin.IfDb.Scalar("SELECT COUNT(*) FROM notitie WHERE note_text = 'Call back'")))
+        Finally
+            QuitOutlook(app)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TrackviewOpensItemsAndStartsNewOnesTrackedForTheCompany()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            Dim compId As Integer = Addin.IfDb.AddCompany("Acme")
+            Addin.IfDb.Execute("INSERT INTO project (name, turnover, opportunity, completed) VALUES ('Alpha', 0, 0, False)")
+            Dim mail As OL.MailItem = CType(app.CreateItem(OL.OlItemType.olMailItem), OL.MailItem)
+            mail.Subject = "Offer"
+            mail.Save()
+            Dim copy As OL.MailItem = CType(mail.Move(app.Session.GetFolderFromID(OutlookAddin.OlPublicMailFolder.EntryId, OutlookAddin.OlPublicMailFolder.StoreId)), OL.MailItem)
+            Addin.IfDb.Execute("INSERT INTO email (comp_id, proj_id, subject, mail_date, entryid, orig_entryid, sender, recipient, incoming) VALUES (" & compId & ", 0, 'Offer', '" & Now & "', '" & copy.EntryID & "', '', 'Bob', 'Me', True)")
+            Addin.IfDb.Execute("INSERT INTO notitie (comp_id, creator, note_text, note_date) VALUES (" & compId & ", 'Someone Else', 'Their note', '" & Today & "')")
+            Dim folder As String = IO.Path.GetTempPath().TrimEnd("/"c)
+            Addin.IfDb.Execute("INSERT INTO document (comp_id, proj_id, author, contact, title, location, doc_date, type) VALUES (" & compId & ", 0, 'Me', '', '" & folder & "', '" & folder & "', '" & Now & "', 'folder')")
+            Addin.IfDb.Execute("INSERT INTO document (comp_id, proj_id, author, contact, title, location, doc_date, type) VALUES (" & compId & ", 0, 'Me', '', '/no/such.doc', '/no/such.doc', '" & Now & "', 'file')")
+            Dim view As frmTrackView = OpenTrackview(app)
+            NewNote(view, "My note")
+            Dim opener As String = FakeProgram("xdg-open")
+
+            SelectOnly(view, "Offer")
+            view.mniOpen.PerformClick()
+            Assert.Equal("Offer", CType(app.ActiveInspector().CurrentItem, OL.MailItem).Subject)
+            app.ActiveInspector().Close(OL.OlInspectorClose.olDiscard)
+            SelectOnly(view, "My note")
+            Assert.Equal({"Track Note"}, Answering(Sub() view.mniOpen.PerformClick()))
+            SelectOnly(view, "Their note")
+            Assert.Equal({"View Note"}, Answering(Sub() view.mniOpen.PerformClick()))
+            SelectOnly(view, "/no/such.doc")
+            Assert.Equal({"File not found" & vbNewLine & vbNewLine & "/no/such.doc"}, Answering(Sub() view.mniOpen.PerformClick()))
+            SelectOnly(view, folder)
+            view.mniOpen.PerformClick()
+            Assert.Equal(folder, ArgsOf(opener))
+
+            ' New items carry "project-company" in Mileage, which tracks them when saved or sent.
+            view.lstProjects.SelectedItem = "Alpha"
+            Dim alpha As Integer = CInt(Addin.IfDb.Scalar("SELECT proj_id FROM project WHERE name = 'Alpha'"))
+            For Each item As MenuItem In {view.mniNewMail, view.mniNewApp, view.mniNewTask}
+                item.PerformClick()
+                Dim insp As OL.Inspector = app.ActiveInspector()
+                Assert.Equal(alpha & "-" & compId, CType(insp.CurrentItem, Object).Mileage)
+                insp.Close(OL.OlInspectorClose.olDiscard)
+            Next
+
+            ' Templates folder: asks for one first, then shows it.
+            Addin.IfTemplatesLoc = ""
+            Assert.Equal(1, Answering(Sub() view.mniNewDoc.PerformClick()).Count)
+            Addin.IfTemplatesLoc = folder
+            IO.File.Delete(opener)
+            view.mniNewDoc.PerformClick()
+            Assert.Equal(folder, ArgsOf(opener))
+
+            Assert.Equal({"About InFocus"}, Answering(Sub() view.mniAbout.PerformClick()))
         Finally
             QuitOutlook(app)
         End Try
