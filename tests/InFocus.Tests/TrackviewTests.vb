@@ -182,4 +182,69 @@ Public Class TrackviewTests
             QuitOutlook(app)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ClickingAColumnSortsByItBothWays()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            Addin.IfDb.AddCompany("Acme")
+            Dim view As frmTrackView = OpenTrackview(app)
+            For Each text As String In {"b", "c", "a"}
+                NewNote(view, text)
+            Next
+            Dim click As Action = Sub() GetType(ListView).GetMethod("OnColumnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(view.lvwTracks, {New ColumnClickEventArgs(1)})
+            Dim order As Func(Of String) = Function() String.Concat(view.lvwTracks.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
+            click()
+            Assert.Equal("abc", order())
+            click()
+            Assert.Equal("cba", order())
+        Finally
+            QuitOutlook(app)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RemovingASentMailAppointmentOrTaskRefreshesAnOpenTrackview()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            Dim compId As Integer = Addin.IfDb.AddCompany("Acme")
+            Dim view As frmTrackView = OpenTrackview(app)
+            Dim kinds As New Dictionary(Of OL.OlDefaultFolders, OL.OlItemType) From {
+                {OL.OlDefaultFolders.olFolderSentMail, OL.OlItemType.olMailItem},
+                {OL.OlDefaultFolders.olFolderCalendar, OL.OlItemType.olAppointmentItem},
+                {OL.OlDefaultFolders.olFolderTasks, OL.OlItemType.olTaskItem}}
+            For Each kind In kinds
+                Dim item As Object = app.Session.GetDefaultFolder(kind.Key).Items.Add(kind.Value)
+                item.Save()
+                Addin.IfDb.Execute("INSERT INTO notitie (comp_id, creator, note_text, note_date) VALUES (" & compId & ", 'Me', '" & kind.Key.ToString() & "', '" & Today & "')")
+                Assert.DoesNotContain(kind.Key.ToString(), Titles(view))
+                item.Delete()
+                Assert.Contains(kind.Key.ToString(), Titles(view))
+            Next
+        Finally
+            QuitOutlook(app)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelpOpensTheHelpFileInTheViewerMonoNames()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            Dim viewer As String = FakeProgram("viewer", "MONO_HELP_VIEWER")
+            Dim chm As String = Addin.IfDir & "InFocus3.chm"
+            Assert.True(IO.File.Exists(chm))
+            CType(InFocusBar(app).Controls(6), Office.CommandBarButton).Execute()
+            Assert.Equal(chm, ArgsOf(viewer))
+            IO.File.Delete(viewer)
+            Addin.IfDb.AddCompany("Acme")
+            OpenTrackview(app).mniHelp.PerformClick()
+            Assert.Equal(chm, ArgsOf(viewer))
+        Finally
+            Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Nothing)
+            QuitOutlook(app)
+        End Try
+    End Sub
 End Class
