@@ -160,7 +160,7 @@ Friend Class frmProjects
         vAddTrac.txtOriginator.Text = vLvi.SubItems(1).Text
         vAddTrac.txtStatus.Text = vLvi.SubItems(2).Text
         vAddTrac.nudTurnOver.Text = vLvi.SubItems(3).Text
-        vAddTrac.nudOpportunity.Text = vLvi.SubItems(4).Text
+        vAddTrac.nudOpportunity.Text = vLvi.SubItems(4).Text.TrimEnd("%"c)
         vAddTrac.txtDescription.Text = vLvi.SubItems(5).Text
         If vLvi.SubItems(6).Text <> "" Then
             vAddTrac.dtpStart.Value = CDate(vLvi.SubItems(6).Text)
