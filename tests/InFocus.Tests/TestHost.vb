@@ -105,6 +105,7 @@ Friend Module Setup
     ''' <summary>Installs, runs the server setup on the mailbox and a new database directory, and the client setup
     ''' is then not needed (the server setup stores the user's settings too). Returns the database path.</summary>
     Function Configured() As String
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Dynamic Solutions\InFocus", False) ' a new user
         Install()
         Dim dbDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
         ServerSetup("Personal Folders", "Contacts", dbDir, Reply(DialogResult.Yes))
