@@ -21,6 +21,12 @@ Namespace StandIn
             BeginInvoke(New MethodInvoker(AddressOf Rebuild))
         End Sub
 
+        ''' <summary>Bars added before the window first shows (an add-in connecting at startup) appear then.</summary>
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            Rebuild()
+        End Sub
+
         Private Sub Rebuild()
             mPending = False
             If IsDisposed Then Return
