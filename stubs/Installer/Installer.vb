@@ -14,7 +14,7 @@ Module Installer
             Console.Error.WriteLine("usage: mono Installer.exe <installDir>")
             Return 1
         End If
-        Dim here As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+        Dim here As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location) & Path.DirectorySeparatorChar
         Dim dir As String = Path.GetFullPath(args(0))
         If Not dir.EndsWith(Path.DirectorySeparatorChar) Then dir &= Path.DirectorySeparatorChar
         Directory.CreateDirectory(dir)

@@ -65,7 +65,7 @@ Friend Module TestHost
     ''' <summary>Runs the installer stand-in into a new directory, as the README does; returns the directory.</summary>
     Function Install() As String
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "infocus-" & Guid.NewGuid().ToString("N"))
-        Assembly.LoadFrom(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Installer.exe")).EntryPoint.Invoke(Nothing, New Object() {New String() {dir}})
+        Assembly.LoadFrom(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TestHost).Assembly.Location), "Installer.exe")).EntryPoint.Invoke(Nothing, New Object() {New String() {dir}})
         Return dir & IO.Path.DirectorySeparatorChar
     End Function
 

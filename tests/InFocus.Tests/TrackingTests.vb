@@ -75,7 +75,7 @@ Public Class TrackingTests
         Dim acme As Integer = Company("Acme")
         AddContact("Ann Lee", "ann@acme.example", "Acme")
         Dim mail As OL.MailItem = CType(Inbox().Add(), OL.MailItem)
-        mail.Subject = "Offer"
+        mail.Subject = "Invoice"
         mail.SenderEmailAddress = "Ann@Acme.example"
         mail.Save()
         mail.Display()
@@ -83,8 +83,8 @@ Public Class TrackingTests
         Dim form As InFocus3.frmMailTrackForm = OpenForm(Of InFocus3.frmMailTrackForm)()
         Assert.Equal("Ann Lee", form.txtFrom.Text)
         form.cmdOk.PerformClick()
-        Dim c As OL.MailItem = CType(Copy("InFocus Mail", "Offer"), OL.MailItem)
-        Assert.Equal("Offer(copy)", c.Subject)
+        Dim c As OL.MailItem = CType(Copy("InFocus Mail", "Invoice"), OL.MailItem)
+        Assert.Equal("Invoice(copy)", c.Subject)
         Assert.Equal({acme & "|Ann Lee|1|" & c.EntryID & "|" & mail.EntryID}, Rows("SELECT comp_id, sender, incoming, entryid, orig_entryid FROM email"))
         CloseItem()
         mail.Display()
