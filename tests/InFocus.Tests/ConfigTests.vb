@@ -115,13 +115,9 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub EveryRunUnregistersTheAddinAndInstallRegistersIt()
+    Public Sub InstallRegistersTheAddinAndEveryRunUnregistersIt()
         Dim installDir As String = Install()
         Dim config As String = installDir & "Config.exe"
-        Using run As Process = Process.Start(New ProcessStartInfo("mono", """" & config & """ uninstall x") With {.UseShellExecute = False})
-            Assert.True(run.WaitForExit(60000))
-        End Using
-        Assert.Null(Registry.ClassesRoot.OpenSubKey("InFocus3.Addin"))
         Using run As Process = Process.Start(New ProcessStartInfo("mono", """" & config & """ install client") With {.UseShellExecute = False})
             Dim waited As Integer = 0
             Do While Registry.ClassesRoot.OpenSubKey("InFocus3.Addin\CLSID")?.GetValue("") Is Nothing AndAlso waited < 60000
@@ -134,5 +130,9 @@ Public Class ConfigTests
         Dim server As RegistryKey = Registry.ClassesRoot.OpenSubKey("CLSID\" & clsid & "\InprocServer32")
         Assert.Equal("InFocus3.Addin", server.GetValue("Class"))
         Assert.Equal(installDir & "InFocus3.dll", CStr(server.GetValue("CodeBase")).Replace("\", "/"))
+        Using run As Process = Process.Start(New ProcessStartInfo("mono", """" & config & """ uninstall x") With {.UseShellExecute = False})
+            Assert.True(run.WaitForExit(60000))
+        End Using
+        Assert.Null(Registry.ClassesRoot.OpenSubKey("InFocus3.Addin"))
     End Sub
 End Class

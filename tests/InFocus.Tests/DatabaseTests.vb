@@ -1,21 +1,7 @@
-Imports Mono.Data.Sqlite
 Imports OL = Microsoft.Office.Interop.Outlook
 
 ' The add-in's database code (AddinDatabase and the licence count) on a database made by the setup, with Outlook running.
 Public Class DatabaseTests
-    ''' <summary>Runs SQL of the test's own with its values as parameters (@p0, @p1, ...).</summary>
-    Private Shared Function Sql(ByVal path As String, ByVal text As String, ParamArray values() As Object) As Object
-        Using conn As New SqliteConnection("Data Source=" & path)
-            conn.Open()
-            Using cmd As New SqliteCommand(text, conn)
-                For i As Integer = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, values(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Shared Function Count(ByVal path As String, ByVal table As String, ByVal column As String, ByVal value As Object) As Long
         Return CLng(Sql(path, "SELECT COUNT(*) FROM " & table & " WHERE " & column & " = @p0", value))
     End Function

@@ -82,7 +82,7 @@ Public Class OptionsProjectsTests
 
     <Fact>
     Public Sub ProjectsAreAddedCheckedEditedFilteredAndDeleted()
-        Configured()
+        Dim path As String = Configured()
         Dim app As OL.Application = StartOutlook()
         Try
             Dim compId As Integer = Addin.IfDb.AddCompany("Acme")
@@ -109,7 +109,7 @@ Public Class OptionsProjectsTests
             projects.lvwProjects.Items(0).Selected = True
             Answering(Sub() projects.cmdEditProject.PerformClick(), ProjectForm("Alpha", "Won"))
             Assert.Equal("Won", projects.lvwProjects.Items(0).SubItems(2).Text)
-            Assert.Equal(40, CInt(Addin.IfDb.Scalar("SELECT opportunity FROM project WHERE name = 'Alpha'")))
+            Assert.Equal(40L, Sql(path, "SELECT opportunity FROM project WHERE name = @p0", "Alpha"))
 
             projects.txtProjQuery.Text = "B"
             Assert.Equal({"Beta"}, names())
@@ -117,7 +117,7 @@ Public Class OptionsProjectsTests
 
             ' Deleting a project deletes what was tracked under it.
             Dim alpha As Integer = CInt(projects.lvwProjects.Items(0).Tag)
-            Addin.IfDb.Execute("INSERT INTO notitie (comp_id, proj_id, creator, note_text, note_date) VALUES (" & compId & ", " & alpha & ", 'Me', 'x', '" & Today & "')")
+            Sql(path, "INSERT INTO notitie (comp_id, proj_id, creator, note_text, note_date) VALUES (@p0, @p1, @p2, @p3, @p4)", compId, alpha, "Me", "x", Today)
             projects.lvwProjects.Items(0).Selected = True
             Answering(Sub() projects.cmdDeleteProject.PerformClick(), Reply(DialogResult.Yes))
             Assert.Equal({"Beta"}, names())

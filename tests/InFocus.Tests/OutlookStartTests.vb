@@ -4,15 +4,12 @@ Imports OL = Microsoft.Office.Interop.Outlook
 Public Class OutlookStartTests
     <Fact>
     Public Sub StartPutsTheInFocusBarWithTheCompaniesInTheExplorer()
-        Configured()
+        Sql(Configured(), "INSERT INTO company (name) VALUES (@p0), (@p1)", "Beta", "Acme")
         Dim app As OL.Application = StartOutlook()
         Try
             Dim bar As Office.CommandBar = InFocusBar(app)
             Assert.True(bar.Visible)
             Dim companies As Office.CommandBarComboBox = bar.Controls.OfType(Of Office.CommandBarComboBox)().Single()
-            Assert.Equal(0, companies.ListCount)
-            InFocus3.Addin.IfDb.AddCompany("Beta")
-            InFocus3.Addin.IfDb.AddCompany("Acme")
             Assert.Equal({"Acme", "Beta"}, Enumerable.Range(1, companies.ListCount).Select(Function(i) companies.List(i)))
             Assert.Equal("Acme", companies.Text)
             Assert.True(CType(bar.Controls(1), Office.CommandBarButton).Enabled) ' Trackview

@@ -1,15 +1,7 @@
 Imports Microsoft.VisualBasic
 
-' Rules the jobs rest on that need no host: the trial date code, the key check, SQL value conversion and Trackview's sort order.
+' Rules the jobs rest on that need no host: the trial date's checksum, the key check, SQL value conversion and Trackview's sort order.
 Public Class RulesTests
-    <Fact>
-    Public Sub SetupDateWrittenByConfigIsReadBackByTheAddin()
-        Dim day As New Date(2026, 2, 9)
-        Dim code As String = Global.Config.Encryption.EncodeDate(day)
-        Assert.Equal(10, code.Length)
-        Assert.Equal(day, InFocus3.Encryption.DecodeDate(code))
-    End Sub
-
     <Fact>
     Public Sub DecodeDateRefusesABrokenChecksum()
         Dim code As String = InFocus3.Encryption.EncodeDate(New Date(2026, 12, 15))

@@ -109,21 +109,25 @@ Friend Module Setup
         Install()
         Dim dbDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
         ServerSetup("Personal Folders", "Contacts", dbDir, Reply(DialogResult.Yes))
-        Dim path As String = IO.Path.Combine(dbDir, "track2000.mdb")
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Dynamic Solutions\InFocus").SetValue("Database", path)
-        Return path
+        Return IO.Path.Combine(dbDir, "track2000.mdb")
+    End Function
+
+    ''' <summary>Runs SQL of the test's own on the database with its values as parameters (@p0, @p1, ...).</summary>
+    Function Sql(ByVal path As String, ByVal text As String, ParamArray values() As Object) As Object
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & path)
+            conn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand(text, conn)
+                For i As Integer = 0 To values.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, values(i))
+                Next
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
     End Function
 
     ''' <summary>Moves the trial's start, as if the setup had run on that day.</summary>
     Sub SetTrialStart(ByVal path As String, ByVal day As Date)
-        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & path)
-            conn.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand("UPDATE setupdata SET storeid = @start WHERE folder = @folder", conn)
-                cmd.Parameters.AddWithValue("@start", InFocus3.Encryption.EncodeDate(day))
-                cmd.Parameters.AddWithValue("@folder", "notes")
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Sql(path, "UPDATE setupdata SET storeid = @p0 WHERE folder = @p1", InFocus3.Encryption.EncodeDate(day), "notes")
     End Sub
 
     ''' <summary>Ends a running Outlook as its user does, closing its windows.</summary>

@@ -83,11 +83,11 @@ Public Class TrackviewTests
 
     <Fact>
     Public Sub TrackviewListsFiltersAssignsAndDeletesTheCompanysItems()
-        Configured()
+        Dim path As String = Configured()
         Dim app As OL.Application = StartOutlook()
         Try
             Addin.IfDb.AddCompany("Acme")
-            Addin.IfDb.Execute("INSERT INTO project (name, turnover, opportunity, completed) VALUES ('Alpha', 0, 0, False)")
+            Sql(path, "INSERT INTO project (name, turnover, opportunity, completed) VALUES (@p0, @p1, @p1, @p2)", "Alpha", 0, False)
             Dim view As frmTrackView = OpenTrackview(app)
             Assert.True(view.Visible)
             Assert.Equal("Trackview - Acme", view.Text)
@@ -119,7 +119,7 @@ Public Class TrackviewTests
             Assert.Equal({"Are you sure you want to delete the tracking data for this item?"},
                          Answering(Sub() view.mniDelete.PerformClick(), Reply(DialogResult.Yes)))
             Assert.Equal({file, "Send offer"}, Titles(view))
-            Assert.Equal(0, CInt(Addin.IfDb.Scalar("SELECT COUNT(*) FROM notitie WHERE note_text = 'Call back'")))
+            Assert.Equal(0L, Sql(path, "SELECT COUNT(*) FROM notitie WHERE note_text = @p0", "Call back"))
         Finally
             QuitOutlook(app)
         End Try
@@ -127,20 +127,21 @@ Public Class TrackviewTests
 
     <Fact>
     Public Sub TrackviewOpensItemsAndStartsNewOnesTrackedForTheCompany()
-        Configured()
+        Dim path As String = Configured()
         Dim app As OL.Application = StartOutlook()
         Try
             Dim compId As Integer = Addin.IfDb.AddCompany("Acme")
-            Addin.IfDb.Execute("INSERT INTO project (name, turnover, opportunity, completed) VALUES ('Alpha', 0, 0, False)")
+            Sql(path, "INSERT INTO project (name, turnover, opportunity, completed) VALUES (@p0, @p1, @p1, @p2)", "Alpha", 0, False)
             Dim mail As OL.MailItem = CType(app.CreateItem(OL.OlItemType.olMailItem), OL.MailItem)
             mail.Subject = "Offer"
             mail.Save()
             Dim copy As OL.MailItem = CType(mail.Move(app.Session.GetFolderFromID(OutlookAddin.OlPublicMailFolder.EntryId, OutlookAddin.OlPublicMailFolder.StoreId)), OL.MailItem)
-            Addin.IfDb.Execute("INSERT INTO email (comp_id, proj_id, subject, mail_date, entryid, orig_entryid, sender, recipient, incoming) VALUES (" & compId & ", 0, 'Offer', '" & Now & "', '" & copy.EntryID & "', '', 'Bob', 'Me', True)")
-            Addin.IfDb.Execute("INSERT INTO notitie (comp_id, creator, note_text, note_date) VALUES (" & compId & ", 'Someone Else', 'Their note', '" & Today & "')")
+            Sql(path, "INSERT INTO email (comp_id, proj_id, subject, mail_date, entryid, orig_entryid, sender, recipient, incoming) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)", compId, 0, "Offer", Now, copy.EntryID, "", "Bob", "Me", True)
+            Sql(path, "INSERT INTO notitie (comp_id, creator, note_text, note_date) VALUES (@p0, @p1, @p2, @p3)", compId, "Someone Else", "Their note", Today)
             Dim folder As String = IO.Path.GetTempPath().TrimEnd("/"c)
-            Addin.IfDb.Execute("INSERT INTO document (comp_id, proj_id, author, contact, title, location, doc_date, type) VALUES (" & compId & ", 0, 'Me', '', '" & folder & "', '" & folder & "', '" & Now & "', 'folder')")
-            Addin.IfDb.Execute("INSERT INTO document (comp_id, proj_id, author, contact, title, location, doc_date, type) VALUES (" & compId & ", 0, 'Me', '', '/no/such.doc', '/no/such.doc', '" & Now & "', 'file')")
+            Dim document As String = "INSERT INTO document (comp_id, proj_id, author, contact, title, location, doc_date, type) VALUES (@p0, @p1, @p2, @p3, @p4, @p4, @p5, @p6)"
+            Sql(path, document, compId, 0, "Me", "", folder, Now, "folder")
+            Sql(path, document, compId, 0, "Me", "", "/no/such.doc", Now, "file")
             Dim view As frmTrackView = OpenTrackview(app)
             NewNote(view, "My note")
             Dim opener As String = FakeProgram("xdg-open")
@@ -161,7 +162,7 @@ Public Class TrackviewTests
 
             ' New items carry "project-company" in Mileage, which tracks them when saved or sent.
             view.lstProjects.SelectedItem = "Alpha"
-            Dim alpha As Integer = CInt(Addin.IfDb.Scalar("SELECT proj_id FROM project WHERE name = 'Alpha'"))
+            Dim alpha As Integer = CInt(Sql(path, "SELECT proj_id FROM project WHERE name = @p0", "Alpha"))
             For Each item As MenuItem In {view.mniNewMail, view.mniNewApp, view.mniNewTask}
                 item.PerformClick()
                 Dim insp As OL.Inspector = app.ActiveInspector()
@@ -206,7 +207,7 @@ Public Class TrackviewTests
 
     <Fact>
     Public Sub RemovingASentMailAppointmentOrTaskRefreshesAnOpenTrackview()
-        Configured()
+        Dim path As String = Configured()
         Dim app As OL.Application = StartOutlook()
         Try
             Dim compId As Integer = Addin.IfDb.AddCompany("Acme")
@@ -218,7 +219,7 @@ Public Class TrackviewTests
             For Each kind In kinds
                 Dim item As Object = app.Session.GetDefaultFolder(kind.Key).Items.Add(kind.Value)
                 item.Save()
-                Addin.IfDb.Execute("INSERT INTO notitie (comp_id, creator, note_text, note_date) VALUES (" & compId & ", 'Me', '" & kind.Key.ToString() & "', '" & Today & "')")
+                Sql(path, "INSERT INTO notitie (comp_id, creator, note_text, note_date) VALUES (@p0, @p1, @p2, @p3)", compId, "Me", kind.Key.ToString(), Today)
                 Assert.DoesNotContain(kind.Key.ToString(), Titles(view))
                 item.Delete()
                 Assert.Contains(kind.Key.ToString(), Titles(view))

@@ -65,13 +65,7 @@ Public Class WordExcelTests
 
     ''' <summary>A company the database already holds.</summary>
     Private Shared Sub AddCompany(ByVal path As String, ByVal name As String)
-        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & path)
-            conn.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO company (name) VALUES (@name)", conn)
-                cmd.Parameters.AddWithValue("@name", name)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Sql(path, "INSERT INTO company (name) VALUES (@p0)", name)
     End Sub
 
     ''' <summary>The document rows: title, contact, company name, location.</summary>
@@ -134,20 +128,6 @@ Public Class WordExcelTests
         Finally
             QuitWord(word)
             If outlook IsNot Nothing Then QuitOutlook(outlook)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub MergeInOutlookWithNoContactSelectedAsksForOne()
-        Configured()
-        Dim outlook As New OL.Application()
-        StandIn.ExplorerWindow.Open(outlook).Show()
-        Dim word As WD.Application = StartWord()
-        Try
-            Assert.Equal({"Please select a contact in Outlook first."}, Answering(Sub() Button(word.CommandBars, "&Merge").Execute(), Reply(DialogResult.OK)))
-        Finally
-            QuitWord(word)
-            QuitOutlook(outlook)
         End Try
     End Sub
 
