@@ -275,6 +275,7 @@ Friend Class frmOptions
 
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+        OutlookAddin.SettingsRefresh()
         Me.Close()
     End Sub
     Private Sub cmdApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdApply.Click
