@@ -87,6 +87,7 @@ Friend Class frmProjects
             lvwProjects.Items.AddRange(arrLvi)
             lvwProjects.EndUpdate()
         End If
+        lvwProjects_SelectedIndexChanged(lvwProjects, EventArgs.Empty)
         Cursor.Current = Cursors.Default
     End Sub
 
