@@ -127,4 +127,38 @@ Public Class OptionsProjectsTests
             QuitOutlook(app)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CancelLeavesTheAddinOnTheStoredFolders()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            Answering(Sub() CType(InFocusBar(app).Controls(3), Office.CommandBarButton).Execute(),
+                Sub(f)
+                    CType(f, frmOptions).cmdSelectSent.PerformClick()
+                    CType(f, frmOptions).cmdCancel.PerformClick()
+                End Sub, PickFolder("Inbox"))
+            Assert.Equal("Sent Items", OutlookAddin.OlSentFolder.Name)
+        Finally
+            QuitOutlook(app)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EditAndDeleteFollowTheSelectionAfterTheListIsRefilled()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            CType(InFocusBar(app).Controls(4), Office.CommandBarButton).Execute()
+            Dim projects As frmProjects = Application.OpenForms.OfType(Of frmProjects)().Single()
+            Answering(Sub() projects.cmdNewProject.PerformClick(), ProjectForm("Alpha"))
+            projects.lvwProjects.Items(0).Selected = True
+            Answering(Sub() projects.cmdEditProject.PerformClick(), ProjectForm("Alpha", "Won"))
+            Assert.False(projects.cmdEditProject.Enabled)
+            Assert.False(projects.cmdDeleteProject.Enabled)
+            projects.cmdClose.PerformClick()
+        Finally
+            QuitOutlook(app)
+        End Try
+    End Sub
 End Class
