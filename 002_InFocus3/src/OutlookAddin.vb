@@ -677,6 +677,7 @@ Public Class OutlookAddin
                             If showPublicWarning Then
                                 warningForm.ShowDialog()
                             End If
+                            OlPublicAppItem = DirectCast(tempitem, Appointment)
                         End If
                     End If
                     ComObject.ComRelease(tempf1, True)

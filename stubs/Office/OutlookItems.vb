@@ -15,6 +15,7 @@ Namespace StandIn
         Friend mToDrafts As Boolean
         Private mEntryID As String = ""
         Private mSavedState As String
+        Private mCloseMode As OL.OlInspectorClose ' the save mode of the close under way
 
         <Browsable(False)> Public MustOverride ReadOnly Property [Class]() As OL.OlObjectClass
         <Browsable(False)> Public ReadOnly Property EntryID() As String
@@ -101,15 +102,19 @@ Namespace StandIn
             Save()
         End Sub
 
-        ''' <summary>Closes the item's inspector, or the item itself when none is open.</summary>
+        ''' <summary>Closes the item's inspector, or the item itself when none is open; called from the item's Close
+        ''' handler, it sets the save mode of the close under way.</summary>
         Public Sub Close(ByVal SaveMode As OL.OlInspectorClose)
+            mCloseMode = SaveMode
             Dim insp As OL.Inspector = OutlookMailbox.Instance.InspectorOf(Me)
             If insp IsNot Nothing Then insp.Close(SaveMode) Else CloseItem(SaveMode)
         End Sub
 
         ''' <summary>Raises the item's Close event and then saves or drops its changes; False when cancelled.</summary>
         Friend Function CloseItem(ByVal mode As OL.OlInspectorClose) As Boolean
+            mCloseMode = mode
             If RaiseItemEvent("Close") Then Return False
+            mode = mCloseMode
             If mode = OL.OlInspectorClose.olPromptForSave AndAlso Not Saved Then
                 Select Case MessageBox.Show("Do you want to save changes?", "Outlook", MessageBoxButtons.YesNoCancel)
                     Case DialogResult.Yes : mode = OL.OlInspectorClose.olSave
