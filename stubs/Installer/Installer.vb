@@ -1,7 +1,7 @@
 ' Stand-in for the Windows installer of InFocus: puts InFocus3.dll, Config.exe and the files beside
 ' them into the install directory, creates the empty default database track2000.mdb there from
-' track2000.sql, and writes Directory, Version and Templates in
-' HKLM\Software\Dynamic Solutions\InFocus (Mono's registry here).
+' track2000.sql, and writes Directory, Version, Templates and the warnings (ShowPublicWarning,
+' ShowWordWarning: on) in HKLM\Software\Dynamic Solutions\InFocus (Mono's registry here).
 ' Run: mono Installer.exe <installDir>
 Imports System.Data.OleDb
 Imports System.IO
@@ -46,6 +46,8 @@ Module Installer
         key.SetValue("Directory", dir)
         key.SetValue("Version", "3.0")
         key.SetValue("Templates", templates)
+        key.SetValue("ShowPublicWarning", "1")
+        key.SetValue("ShowWordWarning", "1")
         key.Close()
 
         Console.WriteLine("InFocus installed in " & dir)
