@@ -252,19 +252,20 @@ Public Class TrackingTests
     End Sub
 
     <Fact>
-    Public Sub PublicItemsAndWordMailWarnWhenTheSettingIsOn()
+    Public Sub PublicItemsAndWordMailWarnAfterAPlainInstallUntilTurnedOff()
         Start()
-        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Dynamic Solutions\InFocus")
+        Dim seen As New List(Of String)
         For Each name As String In {"InFocus Calendar", "InFocus Tasks"}
             Dim item As Object = PublicFolder(name).Items.Add()
             item.Save()
-            For Each setting As String In {"1", "0"}
-                key.SetValue("ShowPublicWarning", setting)
-                Assert.Equal(If(setting = "1", "InFocus", ""), String.Join("", Answering(Sub() item.Display())))
-                app.ActiveInspector().Close(OL.OlInspectorClose.olDiscard)
-            Next
+            seen.Add(String.Join("", Answering(Sub() item.Display(),
+                Sub(f)
+                    CType(f, InFocus3.frmPublicWarning).chkNoWarning.Checked = True
+                    CType(f, InFocus3.frmPublicWarning).OKButton.PerformClick()
+                End Sub)))
+            app.ActiveInspector().Close(OL.OlInspectorClose.olDiscard)
         Next
-        key.SetValue("ShowWordWarning", "1")
+        Assert.Equal({"InFocus", ""}, seen) ' the installer's setting warns until "don't warn me again"
         Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_WORDMAIL", "1")
         Try
             Assert.Equal({"InFocus"}, Answering(Sub() app.CreateItem(OL.OlItemType.olMailItem).Display()))
@@ -272,6 +273,20 @@ Public Class TrackingTests
         Finally
             Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_WORDMAIL", Nothing)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub EditsToAPublicAppointmentOrTaskAreDroppedOnClose()
+        Start()
+        For Each name As String In {"InFocus Calendar", "InFocus Tasks"}
+            Dim item As Object = PublicFolder(name).Items.Add()
+            item.Subject = "Copy"
+            item.Save()
+            Answering(Sub() item.Display())
+            item.Subject = "Changed"
+            Assert.Empty(Answering(Sub() app.ActiveInspector().Close(OL.OlInspectorClose.olPromptForSave), Reply(DialogResult.Yes)))
+            Assert.Equal("Copy", item.Subject)
+        Next
     End Sub
 
     <Fact>
