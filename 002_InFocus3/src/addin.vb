@@ -343,7 +343,7 @@ Friend Class AddinDatabase
         ' Adds a company with name to the database
         Execute("INSERT INTO company (name) VALUES ('" & ConvertString(name) & "')")
         AddCompany = Addin.IfDb.GetLastIdentity()
-        OutlookAddin.FillCompanies()
+        If OutlookAddin.IfCmbBarCompany IsNot Nothing Then OutlookAddin.FillCompanies() ' Outlook's list; Word and Excel have none
     End Function
 
     Public Sub DeleteProject(ByVal id As Integer)

@@ -197,6 +197,23 @@ Public Class WordExcelTests
     End Sub
 
     <Fact>
+    Public Sub ExcelTrackAddsTheContactsNewCompanyAndFilesTheWorkbookUnderIt()
+        Dim db As String = Configured()
+        AddCompany(db, "Zenith") ' the list shows it first, so Track is enabled
+        Dim outlook As OL.Application = OutlookWithContact("Bo Chen", "Nova", "")
+        Dim excel As XL.Application = StartExcel()
+        Try
+            Button(excel.CommandBars, "&Track...").Execute()
+            Application.OpenForms.OfType(Of InFocus3.frmExcelTrackForm)().Single().cmdOk.PerformClick()
+            Dim book As XL.Workbook = excel.ActiveWorkbook
+            Assert.Equal({book.Name & "|Bo Chen|Nova|" & book.Path & "\" & book.Name}, DocumentRows(db))
+        Finally
+            QuitExcel(excel)
+            QuitOutlook(outlook)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExcelTrackIsDisabledWhenTheLastWorkbookClosesAndEnabledOnNewOrOpen()
         Configured()
         Dim excel As XL.Application = StartExcel()
