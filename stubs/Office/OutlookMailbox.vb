@@ -91,7 +91,7 @@ Namespace StandIn
         ''' <summary>Writes the whole mailbox to its file.</summary>
         Friend Sub Save()
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(IO.Path.GetFullPath(mPath)))
-            Using w As XmlWriter = XmlWriter.Create(mPath, New XmlWriterSettings With {.Indent = True})
+            Using w As XmlWriter = XmlWriter.Create(mPath, New XmlWriterSettings With {.Indent = True, .NewLineHandling = NewLineHandling.Entitize})
                 w.WriteStartElement("mailbox")
                 w.WriteAttributeString("store", StoreID)
                 WriteFolder(w, Root)

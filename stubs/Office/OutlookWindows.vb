@@ -114,6 +114,8 @@ Namespace StandIn
             Text = item.GetType().Name & " - " & item.Caption
             Size = New Size(520, 560)
             Dim grid As New PropertyGrid With {.Dock = DockStyle.Fill, .SelectedObject = item, .ToolbarVisible = False, .PropertySort = PropertySort.Alphabetical, .HelpVisible = False}
+            ' Lines typed in a field (Mono's text box ends them with LF) are kept with CR LF, as Outlook keeps them.
+            AddHandler grid.PropertyValueChanged, Sub(s, e) If TypeOf e.ChangedItem.Value Is String Then e.ChangedItem.PropertyDescriptor.SetValue(item, CStr(e.ChangedItem.Value).Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf))
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
             Dim save As New Button With {.Text = "Save"}
             AddHandler save.Click, Sub() item.Save()

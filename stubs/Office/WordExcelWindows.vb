@@ -5,7 +5,7 @@ Namespace StandIn
     Public MustInherit Class OfficeWindow
         Inherits Form
         Private ReadOnly mFiles As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 250}
-        Private ReadOnly mText As New TextBox With {.Multiline = True, .ScrollBars = ScrollBars.Both, .WordWrap = False, .Dock = DockStyle.Fill, .Font = New Font(FontFamily.GenericMonospace, 10)}
+        Private ReadOnly mText As New TextBox With {.Multiline = True, .AcceptsReturn = True, .ScrollBars = ScrollBars.Both, .WordWrap = False, .Dock = DockStyle.Fill, .Font = New Font(FontFamily.GenericMonospace, 10)}
         Private ReadOnly mFolderVariable As String
         Private mShowing As Boolean
         Private mClosing As Boolean
@@ -57,7 +57,7 @@ Namespace StandIn
             Next
             mFiles.SelectedIndex = ActiveIndex() - 1
             Dim shown As String = If(Count() > 0, ActiveText.Replace(vbLf, vbCrLf), "")
-            If mText.Text <> shown Then mText.Text = shown
+            If mText.Text.Replace(vbCrLf, vbLf) <> shown.Replace(vbCrLf, vbLf) Then mText.Text = shown ' Mono's text box ends a typed line with LF
             mText.Enabled = Count() > 0
             Text = AppName & If(Count() > 0, " - " & FileName(ActiveIndex()), "")
             mShowing = False
