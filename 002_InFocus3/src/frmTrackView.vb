@@ -707,16 +707,16 @@ Partial Friend Class frmTrackView
                     mailItem.Display()
                     ComObject.ComRelease(mailItem, True)
                     mailItem = Nothing
-                Catch ex As Exception
+                Catch ex As System.Exception
                     MessageBox.Show("Item has been deleted", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End Try
             Case enmItemType.itApp
                 Try
                     mailItem = OutlookAddin.OlNS.GetItemFromID(tag("orig_entryid"), OutlookAddin.OlCalendarFolder.StoreId)
-                Catch ex As Exception
+                Catch ex As System.Exception
                     Try
                         mailItem = OutlookAddin.OlNS.GetItemFromID(tag("copy_entryid"), OutlookAddin.OlPublicCalendarFolder.StoreId)
-                    Catch ex2 As Exception
+                    Catch ex2 As System.Exception
                         MessageBox.Show("Item has been deleted", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End Try
                 End Try
@@ -746,10 +746,10 @@ Partial Friend Class frmTrackView
             Case enmItemType.itTask
                 Try
                     mailItem = OutlookAddin.OlNS.GetItemFromID(tag("orig_entryid"), OutlookAddin.OlTaskFolder.StoreId)
-                Catch ex As Exception
+                Catch ex As System.Exception
                     Try
                         mailItem = OutlookAddin.OlNS.GetItemFromID(tag("copy_entryid"), OutlookAddin.OlPublicTaskFolder.StoreId)
-                    Catch ex2 As Exception
+                    Catch ex2 As System.Exception
                         MessageBox.Show("Item has been deleted", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End Try
                 End Try

@@ -247,4 +247,34 @@ Public Class TrackviewTests
             QuitOutlook(app)
         End Try
     End Sub
+
+    ''' <summary>Presses Track on the InFocus bar of the open item's window and closes the window.</summary>
+    Private Shared Sub TrackAndClose(ByVal app As OL.Application)
+        CType(app.ActiveInspector().CommandBars.Item("InFocus").Controls(1), Office.CommandBarButton).Execute()
+        app.ActiveInspector().Close(OL.OlInspectorClose.olSave)
+    End Sub
+
+    <Fact>
+    Public Sub TheRowOfAnAppointmentDeletedInOutlookOpensThePublicCopyOrSaysItIsGone()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            Addin.IfDb.AddCompany("Acme")
+            Dim view As frmTrackView = OpenTrackview(app)
+            view.mniNewApp.PerformClick()
+            Dim appt As OL.AppointmentItem = CType(app.ActiveInspector().CurrentItem, OL.AppointmentItem)
+            appt.Subject = "Visit"
+            TrackAndClose(app)
+            appt.Delete()
+            SelectOnly(view, "Visit")
+            view.mniOpen.PerformClick()
+            Dim copy As OL.AppointmentItem = CType(app.ActiveInspector().CurrentItem, OL.AppointmentItem)
+            Assert.Equal("Visit (copy)", copy.Subject) ' the public copy
+            app.ActiveInspector().Close(OL.OlInspectorClose.olDiscard)
+            copy.Delete()
+            Assert.Equal({"Item has been deleted"}, Answering(Sub() view.mniOpen.PerformClick()))
+        Finally
+            QuitOutlook(app)
+        End Try
+    End Sub
 End Class
