@@ -507,7 +507,7 @@ Partial Friend Class frmTrackView
         Dim frm As New frmNoteTrackForm
         frm.NoteId = -1
         frm.Init()
-        frm.txtCompQuery.Text = OutlookAddin.IfCmbBarCompany.Text
+        frm.txtCompQuery.Text = mThisCompany
         frm.lstProjects.SelectedItem = CStr(lstProjects.SelectedItem)
         frm.ShowDialog()
     End Sub
@@ -602,6 +602,7 @@ Partial Friend Class frmTrackView
             mThisContact = OutlookAddin.OlNS.GetItemFromID(entryId, OutlookAddin.OlContactsFolder.StoreId)
         End If
         Dim comp As String = OutlookAddin.IfCmbBarCompany.Text
+        mThisCompany = comp
         Dim val As Object = InFocus3.Addin.IfDb.Scalar("SELECT comp_id FROM company WHERE name = '" & Database.ConvertString(comp, "") & "'")
         If val Is Nothing Then
             mCompId = Addin.IfDb.AddCompany(comp)
@@ -730,7 +731,7 @@ Partial Friend Class frmTrackView
                     Dim frm As New frmNoteTrackForm
                     frm.Init()
                     frm.txtText.Text = lvwTracks.SelectedItems(0).SubItems(1).Text
-                    frm.txtCompQuery.Text = OutlookAddin.IfCmbBarCompany.Text
+                    frm.txtCompQuery.Text = mThisCompany
                     frm.txtCreator.Text = lvwTracks.SelectedItems(0).SubItems(4).Text
                     frm.lstProjects.SelectedItem = CStr(lstProjects.SelectedItem)
                     frm.NoteId = tag("note_id")
@@ -738,7 +739,7 @@ Partial Friend Class frmTrackView
                 Else
                     Dim frm As New frmNoteViewForm
                     frm.txtText.Text = lvwTracks.SelectedItems(0).SubItems(1).Text
-                    frm.txtCompany.Text = OutlookAddin.IfCmbBarCompany.Text
+                    frm.txtCompany.Text = mThisCompany
                     frm.txtCreator.Text = lvwTracks.SelectedItems(0).SubItems(4).Text
                     frm.txtProject.Text = lstProjects.SelectedItem
                     frm.ShowDialog()

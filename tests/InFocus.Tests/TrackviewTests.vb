@@ -277,4 +277,20 @@ Public Class TrackviewTests
             QuitOutlook(app)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ANoteMadeInACompanysTrackviewIsThatCompanysWhateverTheToolbarListShows()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            Addin.IfDb.AddCompany("Acme")
+            OutlookAddin.IfCmbBarCompany.Text = "Bolt" ' a contact's company not yet in the database
+            Dim view As frmTrackView = OpenTrackview(app)
+            Assert.Equal("Acme", OutlookAddin.IfCmbBarCompany.Text) ' adding Bolt filled the list anew
+            NewNote(view, "Call Bolt")
+            Assert.Equal({"Call Bolt"}, Titles(view))
+        Finally
+            QuitOutlook(app)
+        End Try
+    End Sub
 End Class
