@@ -32,7 +32,7 @@ CREATE TABLE project (
 CREATE TABLE email (
     mail_id INTEGER PRIMARY KEY AUTOINCREMENT,
     comp_id INTEGER,
-    proj_id INTEGER,
+    proj_id INTEGER DEFAULT 0,
     subject TEXT,
     sender TEXT,
     recipient TEXT,
@@ -45,7 +45,7 @@ CREATE TABLE email (
 CREATE TABLE appointment (
     app_id INTEGER PRIMARY KEY AUTOINCREMENT,
     comp_id INTEGER,
-    proj_id INTEGER,
+    proj_id INTEGER DEFAULT 0,
     subject TEXT,
     creator TEXT,
     contact TEXT,
@@ -58,7 +58,7 @@ CREATE TABLE appointment (
 CREATE TABLE task (
     task_id INTEGER PRIMARY KEY AUTOINCREMENT,
     comp_id INTEGER,
-    proj_id INTEGER,
+    proj_id INTEGER DEFAULT 0,
     subject TEXT,
     owner TEXT,
     contact TEXT,
@@ -71,7 +71,7 @@ CREATE TABLE task (
 CREATE TABLE notitie (
     note_id INTEGER PRIMARY KEY AUTOINCREMENT,
     comp_id INTEGER,
-    proj_id INTEGER,
+    proj_id INTEGER DEFAULT 0,
     creator TEXT,
     note_text TEXT,
     note_date DATETIME

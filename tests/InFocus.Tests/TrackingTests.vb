@@ -149,7 +149,7 @@ Public Class TrackingTests
             form?.Close()
             CloseItem()
         Next
-        Assert.Equal({"0-" & acme & "|" & acme & "|", "7-" & acme & "|" & acme & "|7"}, Rows("SELECT subject, comp_id, proj_id FROM task ORDER BY task_id"))
+        Assert.Equal({"0-" & acme & "|" & acme & "|0", "7-" & acme & "|" & acme & "|7"}, Rows("SELECT subject, comp_id, proj_id FROM task ORDER BY task_id"))
     End Sub
 
     <Fact>

@@ -293,4 +293,24 @@ Public Class TrackviewTests
             QuitOutlook(app)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AMailTrackedWithoutAProjectIsListedUnderNone()
+        Configured()
+        Dim app As OL.Application = StartOutlook()
+        Try
+            Addin.IfDb.AddCompany("Acme")
+            Dim view As frmTrackView = OpenTrackview(app)
+            view.mniNewMail.PerformClick()
+            Dim mail As OL.MailItem = CType(app.ActiveInspector().CurrentItem, OL.MailItem)
+            mail.Subject = "Hello"
+            mail.To = "ann@acme.example"
+            TrackAndClose(app)
+            view.lstProjects.SelectedItem = "<none>"
+            Press(view, view.tbbProjects)
+            Assert.Equal({"Hello"}, Titles(view))
+        Finally
+            QuitOutlook(app)
+        End Try
+    End Sub
 End Class
