@@ -51,11 +51,11 @@ Namespace StandIn
                 Dim item As ToolStripItem
                 If TypeOf c Is Office.CommandBarComboBox Then
                     Dim combo As Office.CommandBarComboBox = CType(c, Office.CommandBarComboBox)
-                    Dim box As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
+                    Dim box As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDown}
                     For i As Integer = 1 To combo.ListCount
                         box.Items.Add(combo.List(i))
                     Next
-                    box.SelectedIndex = combo.ListIndex - 1
+                    box.Text = combo.Text
                     AddHandler box.SelectedIndexChanged, Sub()
                                                              If box.SelectedIndex + 1 = combo.ListIndex Then Return
                                                              combo.ListIndex = box.SelectedIndex + 1
