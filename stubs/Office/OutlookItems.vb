@@ -500,5 +500,11 @@ Namespace Microsoft.Office.Interop.Outlook
                 Return If(c Is Nothing, "", c.FullName)
             End Get
         End Property
+        ''' <summary>The folder of the linked contact.</summary>
+        Public ReadOnly Property Parent() As Object
+            Get
+                Return CType(Item, StandIn.ItemCore)?.Parent
+            End Get
+        End Property
     End Class
 End Namespace

@@ -186,8 +186,10 @@ Public Class TrackingTests
         Dim task As OL.TaskItem = CType(app.CreateItem(OL.OlItemType.olTaskItem), OL.TaskItem)
         task.Subject = "Call"
         task.Body = "Ring. "
+        task.Links.Add(AddContact("Zoe Kim", "zoe@acme.example", "Acme"))
         task.Display()
         TrackButton().Execute()
+        Assert.Equal("Zoe Kim", OpenForm(Of InFocus3.frmTaskTrackForm)().txtContact.Text) ' its first linked contact
         OpenForm(Of InFocus3.frmTaskTrackForm)().cmdOk.PerformClick()
         Assert.False(TrackButton().Enabled)
         Dim states As New Dictionary(Of OL.OlTaskDelegationState, String) From {

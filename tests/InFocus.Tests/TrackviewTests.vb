@@ -268,7 +268,7 @@ Public Class TrackviewTests
             TrackAndClose(app)
             appt.Delete()
             SelectOnly(view, "Visit")
-            view.mniOpen.PerformClick()
+            Assert.Equal({"InFocus"}, Answering(Sub() view.mniOpen.PerformClick())) ' the public copy warns that it is one
             Dim copy As OL.AppointmentItem = CType(app.ActiveInspector().CurrentItem, OL.AppointmentItem)
             Assert.Equal("Visit (copy)", copy.Subject) ' the public copy
             app.ActiveInspector().Close(OL.OlInspectorClose.olDiscard)
