@@ -66,6 +66,7 @@ Class Database
 
 	Public Function GetLastIdentity() As Integer
 		Dim rd As OleDbDataReader = Query("SELECT @@Identity")
+		If rd Is Nothing Then Return 0 ' Query has shown the error; 0 is no id
 		rd.Read()
 		Dim id As Integer = rd.GetInt32(0)
 		rd.Close()

@@ -31,6 +31,7 @@ Class RegSettings
         End Try
         If hklm Is Nothing Then Exit Sub
 		hklm.SetValue(name, value)
+		hklm.Close()
 	End Sub
 
 	Public Function GetLong(ByRef name As String) As Long

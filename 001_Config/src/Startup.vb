@@ -22,7 +22,7 @@ Class Startup
         End If
 
         Dim RegAddin As Boolean = False
-        If cmdl(cmdl.Length - 2) = "install" Then
+        If cmdl.Length > 1 AndAlso cmdl(cmdl.Length - 2) = "install" Then
             RegAddin = True
         End If
 

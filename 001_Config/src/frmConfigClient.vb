@@ -47,10 +47,12 @@ Public Class frmConfigClient
 			setuprd = db.Query(odbcqry)
 		Catch ex As System.Runtime.InteropServices.COMException
 			MessageBox.Show("An error has occurred while querying the database. Make sure you have selected the correct database. Additional information: " & ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
+			db.Close()
 			Exit Sub
 		End Try
 		If setuprd Is Nothing OrElse setuprd.Read = False Then
 			MessageBox.Show(msgInvalidDatabase, MessageBoxButtons.OK, MessageBoxIcon.Error)
+			db.Close()
 			Exit Sub
 		End If
 
@@ -60,6 +62,7 @@ Public Class frmConfigClient
 
 		If setuprd.Read = False Then
 			MessageBox.Show(msgInvalidDatabase, MessageBoxButtons.OK, MessageBoxIcon.Error)
+			db.Close()
 			Exit Sub
 		End If
 
@@ -68,6 +71,7 @@ Public Class frmConfigClient
 
 		If setuprd.Read = False Then
 			MessageBox.Show(msgInvalidDatabase, MessageBoxButtons.OK, MessageBoxIcon.Error)
+			db.Close()
 			Exit Sub
 		End If
 
@@ -76,6 +80,7 @@ Public Class frmConfigClient
 
 		If setuprd.Read = False Then
 			MessageBox.Show(msgInvalidDatabase, MessageBoxButtons.OK, MessageBoxIcon.Error)
+			db.Close()
 			Exit Sub
 		End If
 
@@ -83,6 +88,7 @@ Public Class frmConfigClient
 		Startup.RegKey.SaveString("PublicTaskStore", setuprd.GetString(1))
 
 		setuprd.Close()
+		db.Close()
 		' read setupdata table ok
 		' database config complete
 

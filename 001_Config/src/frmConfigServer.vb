@@ -270,18 +270,20 @@ Public Class frmConfigServer
     End Sub
 
     Private Sub cmdBrowseOutlook_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBrowseOutlook.Click
-        mMapiFolder = mOlNamespace.PickFolder()
-        If Not (mMapiFolder Is Nothing) Then
+        Dim picked As IFOutlook.MAPIFolder = mOlNamespace.PickFolder()
+        If Not (picked Is Nothing) Then
+            mMapiFolder = picked
             txtIfFolder.Text = mMapiFolder.Name
         End If
     End Sub
 
     Private Sub cmdBrowseContacts_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBrowseContacts.Click
-        mContactsFolder = mOlNamespace.PickFolder()
-        If Not (mContactsFolder Is Nothing) Then
-            ' Only a folder whose default item type is contact is shown as the chosen contacts
-            ' folder.
-            If mContactsFolder.DefaultItemType = Item.wrpType.Contact Then
+        Dim picked As MAPIFolder = mOlNamespace.PickFolder()
+        If Not (picked Is Nothing) Then
+            ' Only a folder whose default item type is contact is kept and shown as the chosen
+            ' contacts folder.
+            If picked.DefaultItemType = Item.wrpType.Contact Then
+                mContactsFolder = picked
                 txtContactsFolder.Text = mContactsFolder.Name
             Else
                 MessageBox.Show("The folder you have selected is not a contacts folder. Please select a valid contacts folder.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

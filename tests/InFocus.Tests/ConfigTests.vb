@@ -72,7 +72,16 @@ Public Class ConfigTests
         Assert.Equal("", form.txtContactsFolder.Text)
         form.txtDatabaseLoc.Text = NewDir()
         Assert.Equal({"Please specify an Outlook folder."}, Answering(Sub() form.cmdOk.PerformClick(), Reply(DialogResult.OK)))
-        form.Close()
+
+        ' A cancelled picker and a refused folder keep the folders picked before.
+        Dim parent As OL.MAPIFolder = New OL.Application().GetNamespace("MAPI").GetDefaultFolder(OL.OlDefaultFolders.olFolderInbox).Folders.Add("Setup " & Guid.NewGuid().ToString("N"))
+        Answering(Sub() form.cmdBrowseOutlook.PerformClick(), PickFolder(parent.Name))
+        Answering(Sub() form.cmdBrowseOutlook.PerformClick())
+        Answering(Sub() form.cmdBrowseContacts.PerformClick(), PickFolder("Contacts"))
+        Answering(Sub() form.cmdBrowseContacts.PerformClick(), PickFolder("Inbox"), Reply(DialogResult.OK))
+        Assert.Empty(Answering(Sub() form.cmdOk.PerformClick()))
+        Assert.Equal(1, parent.Folders.Count)
+        Assert.Equal(New OL.Application().GetNamespace("MAPI").GetDefaultFolder(OL.OlDefaultFolders.olFolderContacts).EntryID, Machine("Contacts"))
     End Sub
 
     Private Shared Function ClientSetup(ByVal path As String) As List(Of String)
@@ -130,8 +139,9 @@ Public Class ConfigTests
         Dim server As RegistryKey = Registry.ClassesRoot.OpenSubKey("CLSID\" & clsid & "\InprocServer32")
         Assert.Equal("InFocus3.Addin", server.GetValue("Class"))
         Assert.Equal(installDir & "InFocus3.dll", CStr(server.GetValue("CodeBase")).Replace("\", "/"))
-        Using run As Process = Process.Start(New ProcessStartInfo("mono", """" & config & """ uninstall x") With {.UseShellExecute = False})
+        Using run As Process = Process.Start(New ProcessStartInfo("mono", """" & config & """") With {.UseShellExecute = False}) ' no arguments
             Assert.True(run.WaitForExit(60000))
+            Assert.Equal(0, run.ExitCode)
         End Using
         Assert.Null(Registry.ClassesRoot.OpenSubKey("InFocus3.Addin"))
     End Sub
