@@ -15,7 +15,8 @@ Public Class ComObject
       mClassName = obj.ToString
     End If
     ' The table is keyed by the underlying object, so wrapping the same object again reuses its id
-    ' and adds one to its count.
+    ' and adds one to its count. A table dropped once empty is started again.
+    If mObjects Is Nothing Then mObjects = New Hashtable
     If mObjects.Contains(obj) Then
       mId = CInt(mObjects(obj))
       mReferenceCounts.SetByIndex(mReferenceCounts.IndexOfKey(mId), CInt(mReferenceCounts(mId)) + 1)
@@ -49,14 +50,14 @@ Public Class ComObject
     End Try
   End Sub
 
-  Public Shared Sub ComRelease(ByVal obj As ComObject, Optional ByVal force As Boolean = True)
+  Public Shared Sub ComRelease(ByVal obj As ComObject, Optional ByVal force As Boolean = False)
     If obj Is Nothing Then Exit Sub
     If obj.mObject Is Nothing Then Exit Sub
     If mObjects Is Nothing Then Exit Sub
     If mObjects.Contains(obj.mObject) Then
       mReferenceCounts.SetByIndex(mReferenceCounts.IndexOfKey(obj.mId), CInt(mReferenceCounts(obj.mId)) - 1)
-      ' Force defaults to True, so a plain ComRelease frees the object even while other wrappers
-      ' of the same object still count it.
+      ' Force frees the object even while other wrappers of the same object still count it; a
+      ' plain ComRelease frees it with the last of them.
       If (force = True) Or (CInt(mReferenceCounts(obj.mId)) = 0) Then
         ComRelease(obj.mObject)
         mObjects.Remove(obj.mObject)
@@ -78,11 +79,12 @@ Public Class ComObject
   Public Shared Sub ReleaseRemaining()
     Dim key As Object
     If mObjects Is Nothing Then Exit Sub
-    ' Keys are typed Object, so this calls the raw overload: each object is freed but the tables
-    ' keep their entries.
+    ' Keys are typed Object, so this calls the raw overload: each object is freed, then the table
+    ' is dropped so that none is freed again.
     For Each key In mObjects.Keys
       ComRelease(key)
     Next
+    mObjects = Nothing
   End Sub
 
 #End Region

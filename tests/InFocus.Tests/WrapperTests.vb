@@ -26,19 +26,18 @@ Public Class WrapperTests
 
     <Fact>
     Public Sub WrappingAnObjectAgainCountsItAndReleasesTakeItOut()
-        Dim kept As New InFocus3.ComObject(New Object()) ' the table is dropped once empty
+        InFocus3.ComObject.ReleaseRemaining() ' as the add-in's cleanup does; the table is dropped
         Dim target As New Object()
         Dim first As New InFocus3.ComObject(target)
         Dim second As New InFocus3.ComObject(target)
         Assert.Equal(2, Counted(first))
-        InFocus3.ComObject.ComRelease(first, False)
+        InFocus3.ComObject.ComRelease(first)
         Assert.Equal(1, Counted(second))
         InFocus3.ComObject.ComRelease(second, False)
-        Assert.Equal(0, Counted(second))
+        Assert.Equal(0, Counted(second)) ' the table is dropped once empty, and wrapping starts it again
         Dim third As New InFocus3.ComObject(target)
         Dim fourth As New InFocus3.ComObject(target)
-        InFocus3.ComObject.ComRelease(third) ' forced: gone though another wrapper still counts it
+        InFocus3.ComObject.ComRelease(third, True) ' forced: gone though another wrapper still counts it
         Assert.Equal(0, Counted(fourth))
-        Assert.Equal(1, Counted(kept))
     End Sub
 End Class
