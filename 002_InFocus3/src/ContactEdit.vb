@@ -100,7 +100,7 @@ Friend Class ContactEdit : Inherits ItemBase
 
         objCmdBars = mInspector.CommandBars
 
-        For i = 1 To objCmdBars.Count
+        For i = objCmdBars.Count To 1 Step -1
             objNewBar = objCmdBars.Item(i)
             If objNewBar.Name = "InFocus" Then
                 objNewBar.Delete()

@@ -19,8 +19,8 @@ Friend Class ItemTrack
         Dim objCommandBar As IFOffice.CommandBar
         Dim objCommandBars As IFOffice.CommandBars = mInspector.CommandBars
         ' Deletes any "InFocus" bar already on the inspector so the Track button is not added
-        ' twice.
-        For i As Integer = 1 To objCommandBars.Count
+        ' twice. The loop runs from the end, so a delete shifts no bar still to be read.
+        For i As Integer = objCommandBars.Count To 1 Step -1
             objCommandBar = objCommandBars.Item(i)
             If objCommandBar.Name = "InFocus" Then objCommandBar.Delete()
             ComObject.ComRelease(objCommandBar, True)

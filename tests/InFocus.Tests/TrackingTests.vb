@@ -92,6 +92,29 @@ Public Class TrackingTests
     End Sub
 
     <Fact>
+    Public Sub ABarOfTheSameNameAlreadyInTheWindowIsReplaced()
+        Dim earlier As OL.Inspectors.NewInspectorEventHandler =
+            Sub(i)
+                i.CommandBars.Add("InFocus") ' left there before the add-in sees the window, followed by another
+                i.CommandBars.Add("Standard")
+            End Sub
+        Dim inspectors As OL.Inspectors = New OL.Application().Inspectors
+        AddHandler inspectors.NewInspector, earlier
+        Try
+            Start()
+            Dim mail As Object = Inbox().Add()
+            mail.Save()
+            mail.Display()
+            Assert.Equal("&Track", TrackButton().Caption)
+            CloseItem()
+            AddContact("Ann Lee", "", "").Display()
+            Assert.Equal("&Trackview", TrackButton().Caption)
+        Finally
+            RemoveHandler inspectors.NewInspector, earlier
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ANewMailNeedsARecipientAndItsCopyIsReplacedWhenSent()
         Start()
         Company("Acme")
