@@ -118,11 +118,13 @@ Partial Friend Class frmMailTrackForm
                     End If
                     p.DoBinaryStep()
                 Else
-                    iFound = True
+                    ' An entry without an address, such as a distribution list, sorts first.
+                    first = current
                 End If
                 If Not item Is Nothing And CurrEmail <> ItemEmail Then
                     ComObject.ComRelease(item, True)
                     item = Nothing
+                    c = Nothing ' released with item, so it is not read below
                 End If
             Loop
             If c Is Nothing Then
