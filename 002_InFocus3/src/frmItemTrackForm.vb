@@ -108,14 +108,14 @@ Partial Friend Class frmItemTrackForm
 	End Sub
 	
     Private Sub txtCompQuery_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCompQuery.TextChanged
-        ' Doubling quotes keeps the typed text inside the filter literal, and the trailing * makes
-        ' it a prefix match: O'Br becomes name LIKE 'O''Br*'. Empty text gives LIKE '*', which
-        ' shows every named row.
-        dvwCompanies.RowFilter = "name LIKE '" & txtCompQuery.Text.Replace("'", "''") & "*'"
+        ' Doubling quotes keeps the typed text inside the filter literal, a typed bracket or
+        ' wildcard is bracketed so it matches itself, and the trailing * makes it a prefix match:
+        ' O'Br becomes name LIKE 'O''Br*'. Empty text gives LIKE '*', which shows every named row.
+        dvwCompanies.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(txtCompQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
 	End Sub
 	
 	Private Sub txtProjQuery_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtProjQuery.TextChanged
-		dvwProjects.RowFilter = "name LIKE '" & txtProjQuery.Text.Replace("'", "''") & "*'"
+		dvwProjects.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(txtProjQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
 	End Sub
 	
 	Private Sub frmItemTrackForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -140,8 +140,8 @@ Partial Friend Class frmItemTrackForm
         End If
 
         ' The filters are applied after both tables are filled, so the lists show the loaded rows.
-        dvwCompanies.RowFilter = "name LIKE '" & txtCompQuery.Text.Replace("'", "''") & "*'"
-        dvwProjects.RowFilter = "name LIKE '" & txtProjQuery.Text.Replace("'", "''") & "*'"
+        dvwCompanies.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(txtCompQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
+        dvwProjects.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(txtProjQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
     End Sub
 	
     Private Sub lstCompanies_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstCompanies.SelectedIndexChanged

@@ -105,8 +105,9 @@ Friend Class frmProjects
         If Not Addin.IfDb Is Nothing Then
             mProjDataAdapter = Addin.IfDb.GetAdapter("SELECT * FROM project ORDER BY name")
             ' Prefix match: typing ab gives name LIKE 'ab*'. Apostrophes are doubled so a typed
-            ' quote stays inside the literal, and an empty box matches every name.
-            dvwProjects.RowFilter = "name LIKE '" & txtProjQuery.Text.Replace("'", "''") & "*'"
+            ' quote stays inside the literal, brackets and wildcards are bracketed so they match
+            ' themselves, and an empty box matches every name.
+            dvwProjects.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(txtProjQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
             dvwProjects.Table = New DataTable("projects")
             mProjDataAdapter.Fill(dvwProjects.Table)
             FillProjects()
@@ -196,7 +197,7 @@ Friend Class frmProjects
     End Sub
 
     Private Sub txtProjQuery_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtProjQuery.TextChanged
-        dvwProjects.RowFilter = "name LIKE '" & txtProjQuery.Text.Replace("'", "''") & "*'"
+        dvwProjects.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(txtProjQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
         FillProjects()
     End Sub
 

@@ -35,9 +35,10 @@ Public Class frmSelectCompany
     End Sub
 
     Private Sub txtQuery_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtQuery.TextChanged
-        ' Doubling quotes keeps a name like O'Neil inside the literal. The trailing * makes a
-        ' prefix match, so "ab" gives name LIKE 'ab*' and empty text matches every row.
-        mDataView.RowFilter = "name LIKE '" & txtQuery.Text.Replace("'", "''") & "*'"
+        ' Doubling quotes keeps a name like O'Neil inside the literal, and bracketing keeps a typed
+        ' bracket or wildcard a plain character. The trailing * makes a prefix match, so "ab"
+        ' gives name LIKE 'ab*' and empty text matches every row.
+        mDataView.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(txtQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
     End Sub
 
     Private Sub lstCompanies_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstCompanies.DoubleClick

@@ -629,7 +629,7 @@ Partial Friend Class frmTrackView
 
         mProjDataAdapter.Fill(dvwProjects.Table)
 
-        dvwProjects.RowFilter = "name LIKE '" & Me.txtProjQuery.Text.Replace("'", "''") & "*'"
+        dvwProjects.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(Me.txtProjQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
 
         If (lvwTracks.Items.Count > 0) Then
             lstProjects.SelectedIndex = 0
@@ -1028,7 +1028,7 @@ Partial Friend Class frmTrackView
     End Sub
 
     Private Sub txtProjQuery_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtProjQuery.TextChanged
-        dvwProjects.RowFilter = "name LIKE '" & Me.txtProjQuery.Text.Replace("'", "''") & "*'"
+        dvwProjects.RowFilter = "name LIKE '" & System.Text.RegularExpressions.Regex.Replace(Me.txtProjQuery.Text.Replace("'", "''"), "[\[\]*%]", "[$0]") & "*'"
     End Sub
 
     Private Sub mniHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mniHelp.Click

@@ -113,6 +113,8 @@ Public Class OptionsProjectsTests
 
             projects.txtProjQuery.Text = "B"
             Assert.Equal({"Beta"}, names())
+            projects.txtProjQuery.Text = "B[" ' a bracket is a plain character
+            Assert.Empty(names())
             projects.txtProjQuery.Text = ""
 
             ' Deleting a project deletes what was tracked under it.
