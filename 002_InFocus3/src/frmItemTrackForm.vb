@@ -75,9 +75,12 @@ Partial Friend Class frmItemTrackForm
                 .Add(dvwCompanies.Item(i).Item(1))
             Next
 
-            ' Selecting the first match sets mCompId and enables the Track button.
+            ' Selecting the first match sets mCompId and enables the Track button. With no match,
+            ' typed text enables it too, and OK adds that text as a new company.
             If lstCompanies.Items.Count > 0 Then
                 lstCompanies.SelectedIndex = 0
+            Else
+                cmdOk.Enabled = (txtCompQuery.Text <> "")
             End If
         End With
 

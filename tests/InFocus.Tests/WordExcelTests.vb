@@ -179,7 +179,6 @@ Public Class WordExcelTests
     <Fact>
     Public Sub ExcelTrackAddsTheContactsNewCompanyAndFilesTheWorkbookUnderIt()
         Dim db As String = Configured()
-        AddCompany(db, "Zenith") ' the list shows it first, so Track is enabled
         Dim outlook As OL.Application = OutlookWithContact("Bo Chen", "Nova", "")
         Dim excel As XL.Application = StartExcel()
         Try
