@@ -41,17 +41,20 @@ Public Class ExcelAddin
         Dim objExplorer As InFocus3.IFOutlook.MAPIFolder
 
         'If we need to get Outlook
+        ComObject.ComRelease(OlApp, True)
         OlApp = InFocus3.IFOutlook.Application.GetRunning()
         If OlApp Is Nothing Then Exit Sub
 
         'Get all the outlook objects we might want
+        ComObject.ComRelease(OlNS, True)
         OlNS = OlApp.GetMapiNamespace
         ComObject.ComRelease(OlContactsFolder, True)
         OlContactsFolder = OlNS.GetFolderFromID(Addin.IfContactsEntry, Addin.IfContactsStore)
+        ComObject.ComRelease(OlExpl, True)
         OlExpl = OlApp.ActiveExplorer
 
         'If we're in Outlook and we have a contacts folder, try to get selected contact
-        objExplorer = OlExpl.CurrentFolder
+        If Not OlExpl Is Nothing Then objExplorer = OlExpl.CurrentFolder
         If Not objExplorer Is Nothing Then
             If IFOutlook.MAPIFolder.EqualOrParent(objExplorer, OlContactsFolder) Then
                 objSel = OlExpl.Selection
@@ -65,6 +68,7 @@ Public Class ExcelAddin
                     Else
                         ComObject.ComRelease(objItem, True)
                         objItem = Nothing
+                        ComObject.ComRelease(OlContact, True)
                         OlContact = Nothing
                     End If
                 End If
@@ -147,8 +151,9 @@ Public Class ExcelAddin
 
         Try
             exWorkbook = ExApp.ActiveWorkbook
-        Catch ex As Exception
+        Catch ex As System.Exception
             MessageBox.Show(ex)
+            Exit Sub
         End Try
         exWorkbook.Save()
 

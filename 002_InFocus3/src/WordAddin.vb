@@ -44,10 +44,12 @@ Public Class WordAddin
 
         ' Attaches to an already running Outlook; when none runs, OlApp is Nothing, and the merge
         ' handler reports that.
+        ComObject.ComRelease(OlApp, True)
         OlApp = IFOutlook.Application.GetRunning()
 
         If Not OlApp Is Nothing Then
 
+            ComObject.ComRelease(OlNS, True)
             OlNS = OlApp.GetMapiNamespace()
 
             ' The contacts folder is resolved again on each call, so the previous wrapper is
@@ -56,9 +58,10 @@ Public Class WordAddin
 
             OlContactsFolder = OlNS.GetFolderFromID(Addin.IfContactsEntry, Addin.IfContactsStore)
 
+            ComObject.ComRelease(OlExpl, True)
             OlExpl = OlApp.ActiveExplorer
 
-            activeFolder = OlExpl.CurrentFolder
+            If Not OlExpl Is Nothing Then activeFolder = OlExpl.CurrentFolder
             If Not activeFolder Is Nothing Then
                 ' The selection is read only when the active folder is the contacts folder or
                 ' below it; outside it, or with nothing selected, the contact held from an earlier
@@ -78,6 +81,7 @@ Public Class WordAddin
                             ComObject.ComRelease(wrpItem, True)
                             wrpItem = Nothing
                             ' A selected item that is not a contact clears the held contact.
+                            ComObject.ComRelease(OlContact, True)
                             OlContact = Nothing
                         End If
                     End If

@@ -122,6 +122,8 @@ Public Class WordExcelTests
             Dim merge As Office.CommandBarButton = Button(word.CommandBars, "&Merge")
             Assert.Equal({"Please select a contact in Outlook first."}, Answering(Sub() merge.Execute(), Reply(DialogResult.OK)))
             Assert.Equal(text, word.ActiveDocument.Content.Text)
+            outlook = New OL.Application() ' running, with no explorer window
+            Assert.Equal({"Please select a contact in Outlook first."}, Answering(Sub() merge.Execute(), Reply(DialogResult.OK)))
             outlook = OutlookWithContact("Ann Lee", "Zenith", "1 Main St" & vbCrLf & "Springfield")
             Assert.Empty(Answering(Sub() merge.Execute()))
             Assert.Equal("Dear Ann Lee of Zenith," & vbCr & "1 Main St" & vbCr & "Springfield" & vbCr, word.ActiveDocument.Content.Text)
@@ -195,9 +197,13 @@ Public Class WordExcelTests
     <Fact>
     Public Sub ExcelTrackIsDisabledWhenTheLastWorkbookClosesAndEnabledOnNewOrOpen()
         Configured()
-        Dim excel As XL.Application = StartExcel()
+        Dim outlook As New OL.Application() ' running, with no explorer window
+        Dim excel As New XL.Application() ' started with no workbook
+        Connect(excel)
         Try
             Dim track As Office.CommandBarButton = Button(excel.CommandBars, "&Track...")
+            Assert.Single(Answering(Sub() track.Execute(), Reply(DialogResult.OK))) ' no workbook to save, said once
+            excel.Workbooks.Add()
             Dim second As XL.Workbook = excel.Workbooks.Add()
             second.Save()
             second.Close()
@@ -211,6 +217,7 @@ Public Class WordExcelTests
             Assert.True(track.Enabled)
         Finally
             QuitExcel(excel)
+            QuitOutlook(outlook)
         End Try
     End Sub
 End Class

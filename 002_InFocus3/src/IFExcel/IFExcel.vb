@@ -35,6 +35,8 @@ Namespace IFExcel
         ' GetActiveObject throws when no Excel instance is registered, and the empty catch leaves
         ' app as Nothing.
         app = System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application")
+        ' Only the reference this check took is given back; Excel itself stays.
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(app)
       Catch
       End Try
       IsRunning = Not (app Is Nothing)

@@ -34,6 +34,8 @@ Public Class Application
             ' Throws when no Word instance is registered as running. The empty Catch then leaves
             ' app as Nothing, so the result is False.
             app = Marshal.GetActiveObject("Word.Application")
+            ' Only the reference this check took is given back; Word itself stays.
+            Marshal.ReleaseComObject(app)
         Catch
         End Try
         Return Not (app Is Nothing)
