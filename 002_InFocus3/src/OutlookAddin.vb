@@ -563,6 +563,7 @@ Public Class OutlookAddin
     Private Shared Sub OptionsClicked()
         optionsForm = New frmOptions
         optionsForm.ShowDialog()
+        optionsForm.Dispose()
         optionsForm = Nothing
     End Sub
 
@@ -631,6 +632,7 @@ Public Class OutlookAddin
 
                     If copiedItem Then
                         copiedItem = False
+                        ComObject.ComRelease(tempitem, False)
                         Exit Sub
                     Else
                         Dim tempf As MAPIFolder = tempitem.Parent

@@ -48,6 +48,7 @@ Class RegSettings
         End Try
         If Not key Is Nothing Then
             key.SetValue(name, value)
+            key.Close()
         End If
 
     End Sub

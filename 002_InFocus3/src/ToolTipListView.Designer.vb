@@ -8,6 +8,11 @@ Partial Class ToolTipListView
                 components.Dispose()
             End If
 
+            If Not (mToolTip Is Nothing) Then
+                mToolTip.Dispose()
+                mDelayTimer.Dispose()
+                mAutoPopTimer.Dispose()
+            End If
             mToolTip = Nothing
             mDelayTimer = Nothing
             mAutoPopTimer = Nothing

@@ -173,6 +173,7 @@ Partial Class ToolTipListView
         dc = CreateGraphics()
 
         width = dc.MeasureString(item.Text, item.Font).Width
+        dc.Dispose()
         Dim rect As Rectangle
         rect = item.Bounds
         ' Registers the full text only when it is wider than the item's bounds; for example, text
@@ -190,6 +191,7 @@ Partial Class ToolTipListView
 
         dc = CreateGraphics()
         width = dc.MeasureString(subItem.Text, subItem.Font).Width
+        dc.Dispose()
         ' Compares against the width of the column whose index the caller passes.
         If width > Columns(column).Width Then
             SetToolTipText(subItem, subItem.Text)

@@ -266,6 +266,7 @@ Public NotInheritable Class Addin
     ''' </summary>
     Friend Shared Sub Cleanup()
         If Not aboutForm Is Nothing Then DisposeForm(CType(aboutForm, Form))
+        aboutForm = Nothing ' DisposeForm clears only the converted copy
 
         If Not IfDb Is Nothing Then
             IfDb.Close()

@@ -110,6 +110,7 @@ Friend Class Database
     Public Function GetLastIdentity() As Integer
         'Quick an dirty method with Access-2000 (only one connection!)
         Dim r As OleDbDataReader = Query("SELECT @@Identity")
+        If r Is Nothing Then Return 0 ' Query has shown the error; 0 is no id
         r.Read()
         Dim retorn As Integer = r.GetInt32(0)
         r.Close()

@@ -96,6 +96,7 @@ Friend Class frmOptions
             mDBChanged = True
             mDirty = True
         End If
+        oBrowse.Dispose()
     End Sub
     Private Sub cmdTemplateBrowse_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTemplateBrowse.Click
         Dim sPath As String

@@ -152,6 +152,7 @@ Friend Class Shell32
             ' The key is the size letter plus the system icon index, e.g. "s3". Both lists can
             ' hold index 3, so the prefix keeps them apart.
             If mMapping.ContainsKey(CType(ch, String) & shfi.iIcon.ToString()) Then
+                User32.DestroyIcon(shfi.hIcon) ' the list holds this icon already
                 Return CInt(mMapping(CType(ch, String) & shfi.iIcon.ToString()))
             Else
                 Dim ico As Icon = Icon.FromHandle(shfi.hIcon)
@@ -166,6 +167,7 @@ Friend Class Shell32
         Else
             Dim ch As Char = "l"c
             If mMapping.ContainsKey(CType(ch, String) & shfi.iIcon.ToString()) Then
+                User32.DestroyIcon(shfi.hIcon) ' the list holds this icon already
                 Return CInt(mMapping(CType(ch, String) & shfi.iIcon.ToString()))
             Else
                 Dim ico As Icon = Icon.FromHandle(shfi.hIcon)
