@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 
 Class Startup
-	Private Shared mConfigAddinForm As frmConfigClient
+	Private Shared mConfigClientForm As frmConfigClient
 	Private Shared mConfigServerForm As frmConfigServer
 	Private Shared mIfKey As RegSettings
 	Public Shared ReadOnly Property RegKey() As RegSettings
@@ -46,8 +46,8 @@ Class Startup
                 mConfigServerForm = New frmConfigServer
                 mConfigServerForm.ShowDialog()
             Else
-                mConfigAddinForm = New frmConfigClient()
-                mConfigAddinForm.ShowDialog()
+                mConfigClientForm = New frmConfigClient()
+                mConfigClientForm.ShowDialog()
             End If
         End If
     End Sub

@@ -97,7 +97,7 @@ Public Class frmConfigClient
 		MessageBox.Show("InFocus has been configured and is now ready for use!", MessageBoxButtons.OK, MessageBoxIcon.Information)
 	End Sub
 
-	Private Sub frmConfigAddin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub frmConfigClient_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		txtDatabaseLoc.Text = Startup.RegKey.GetString("Database")
 	End Sub
 

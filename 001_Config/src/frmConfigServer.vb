@@ -43,7 +43,7 @@ Public Class frmConfigServer
     ''' If Outlook cannot be started the form closes at once, so the other handlers can assume
     ''' mOlApp is set.
     ''' </summary>
-    Private Sub frmConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmConfigServer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mOlApp = InFocus3.IFOutlook.Application.Start()
         If mOlApp Is Nothing Then
             MessageBox.Show("Could not start Outlook. Make sure Outlook is properly installed and not running.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -58,12 +58,12 @@ Public Class frmConfigServer
     End Sub
 
     Private Sub cmdBrowseDatabase_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBrowseDatabase.Click
-        Dim buttonClick As New BrowseForFolder
-        buttonClick.Description = "Please select your database directory"
-        buttonClick.Style = BrowseForFolder.Styles.RestrictToFilesystem
+        Dim oBrowse As New BrowseForFolder
+        oBrowse.Description = "Please select your database directory"
+        oBrowse.Style = BrowseForFolder.Styles.RestrictToFilesystem
 
-        If (buttonClick.ShowDialog() = DialogResult.OK) Then
-            Me.txtDatabaseLoc.Text = buttonClick.Path
+        If (oBrowse.ShowDialog() = DialogResult.OK) Then
+            Me.txtDatabaseLoc.Text = oBrowse.Path
         End If
     End Sub
 
