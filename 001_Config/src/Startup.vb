@@ -12,10 +12,7 @@ Class Startup
 
 	<STAThread()> _
 	Public Shared Sub Main()
-		Dim cmdl() As String
-		Dim cmdline As String = Environment.CommandLine()
-
-		cmdl = cmdline.Split(" "c)
+		Dim cmdl() As String = Environment.CommandLine().Split(" "c)
         Dim launchServer As Boolean = False
         If cmdl(cmdl.Length - 1) = "server" Then
             launchServer = True

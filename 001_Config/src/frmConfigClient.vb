@@ -13,14 +13,12 @@ Public Class frmConfigClient
 
 	Private Sub cmdBrowseDatabase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowseDatabase.Click
 		Dim dlgOpen As New OpenFileDialog
-		Dim filename As String
 
 		dlgOpen.Filter = "Access databases (*.mdb)|*.mdb"
 		dlgOpen.Title = "Please select the directory on the server where your central database is located."
 		dlgOpen.CheckFileExists = True
 		If dlgOpen.ShowDialog(Me) = DialogResult.OK Then
-			filename = dlgOpen.FileName
-			txtDatabaseLoc.Text = filename
+			txtDatabaseLoc.Text = dlgOpen.FileName
 		End If
 	End Sub
 
