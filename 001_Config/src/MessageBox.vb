@@ -15,11 +15,11 @@ Class MessageBox
     ' add new (exception) overload show methods here
     ' so that exceptions are automatically handled
     Public Shared Function Show(ByVal ex As Exception) As DialogResult
-        Return Show(ex.Message & Chr(13) & Chr(10) & ex.TargetSite.Name & Chr(13) & Chr(10) & ex.StackTrace, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Return Show(ex.Message & vbCrLf & ex.TargetSite.Name & vbCrLf & ex.StackTrace, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Function
 
     Public Shared Function Show(ByVal ex As Exception, ByVal text As String) As DialogResult
-        Return Show(ex.Message & Chr(13) & Chr(10) & ex.TargetSite.Name & Chr(13) & Chr(10) & ex.StackTrace & Chr(13) & Chr(10) & text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Return Show(ex.Message & vbCrLf & ex.TargetSite.Name & vbCrLf & ex.StackTrace & vbCrLf & text, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Function
 
 End Class
