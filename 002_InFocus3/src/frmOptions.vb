@@ -195,7 +195,7 @@ Friend Class frmOptions
             OutlookAddin.SettingsRefresh()
         End If
     End Function
-    Private Sub txtReport_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTemplates.TextChanged
+    Private Sub txtTemplates_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTemplates.TextChanged
         mTempChanged = True
         mDirty = True
     End Sub
