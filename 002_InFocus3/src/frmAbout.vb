@@ -16,7 +16,7 @@ Friend Class frmAbout
     End Sub
 
 #Region "Windows Form Designer generated code "
-    Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
+    Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
 
         Me.Close()
 
