@@ -155,26 +155,26 @@ Friend Class frmProjects
     ''' the same change in the other.
     ''' </summary>
     Private Sub EditProject()
-        Dim vAddTrac As New frmAddProject
+        Dim vFrmAddProject As New frmAddProject
         Dim vLvi As ListViewItem
         vLvi = lvwProjects.SelectedItems.Item(0)
-        vAddTrac.txtName.Text = vLvi.SubItems(0).Text
-        vAddTrac.txtOriginator.Text = vLvi.SubItems(1).Text
-        vAddTrac.txtStatus.Text = vLvi.SubItems(2).Text
-        vAddTrac.nudTurnOver.Text = vLvi.SubItems(3).Text
-        vAddTrac.nudOpportunity.Text = vLvi.SubItems(4).Text.TrimEnd("%"c)
-        vAddTrac.txtDescription.Text = vLvi.SubItems(5).Text
+        vFrmAddProject.txtName.Text = vLvi.SubItems(0).Text
+        vFrmAddProject.txtOriginator.Text = vLvi.SubItems(1).Text
+        vFrmAddProject.txtStatus.Text = vLvi.SubItems(2).Text
+        vFrmAddProject.nudTurnOver.Text = vLvi.SubItems(3).Text
+        vFrmAddProject.nudOpportunity.Text = vLvi.SubItems(4).Text.TrimEnd("%"c)
+        vFrmAddProject.txtDescription.Text = vLvi.SubItems(5).Text
         If vLvi.SubItems(6).Text <> "" Then
-            vAddTrac.dtpStart.Value = CDate(vLvi.SubItems(6).Text)
+            vFrmAddProject.dtpStart.Value = CDate(vLvi.SubItems(6).Text)
         End If
         If vLvi.SubItems(7).Text <> "" Then
-            vAddTrac.dtpEnd.Value = CDate(vLvi.SubItems(7).Text)
+            vFrmAddProject.dtpEnd.Value = CDate(vLvi.SubItems(7).Text)
         End If
-        vAddTrac.chkCompleted.Checked = (vLvi.SubItems(8).Text = "yes")
-        vAddTrac.Text = "Edit Project"
-        vAddTrac.Owner = Me
-        vAddTrac.ProjectId = CInt(vLvi.Tag)
-        vAddTrac.ShowDialog()
+        vFrmAddProject.chkCompleted.Checked = (vLvi.SubItems(8).Text = "yes")
+        vFrmAddProject.Text = "Edit Project"
+        vFrmAddProject.Owner = Me
+        vFrmAddProject.ProjectId = CInt(vLvi.Tag)
+        vFrmAddProject.ShowDialog()
     End Sub
 
     Private Sub DeleteProject()
