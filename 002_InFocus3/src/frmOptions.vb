@@ -84,28 +84,24 @@ Friend Class frmOptions
         End If
     End Sub
     Private Sub cmdDbBrowse_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDbBrowse.Click
-        Dim sPath As String
         Dim oBrowse As New OpenFileDialog
         ' CheckFileExists means an OK result always names an existing .mdb file.
         oBrowse.Filter = "Access databases (*.mdb)|*.mdb"
         oBrowse.Title = "Please select the directory on the server where your central database is located."
         oBrowse.CheckFileExists = True
         If oBrowse.ShowDialog(Me) = DialogResult.OK Then
-            sPath = oBrowse.FileName
-            txtDatabase.Text = sPath
+            txtDatabase.Text = oBrowse.FileName
             mDBChanged = True
             mDirty = True
         End If
         oBrowse.Dispose()
     End Sub
     Private Sub cmdTemplateBrowse_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTemplateBrowse.Click
-        Dim sPath As String
         Dim oBrowse As New BrowseForFolder
         oBrowse.Description = "Please select your Word templates directory"
         oBrowse.Style = BrowseForFolder.Styles.RestrictToFilesystem
         If oBrowse.ShowDialog = DialogResult.OK Then
-            sPath = oBrowse.Path
-            txtTemplates.Text = sPath
+            txtTemplates.Text = oBrowse.Path
             mTempChanged = True
             mDirty = True
         End If
