@@ -224,7 +224,7 @@ Public Class WordAddin
             Else
                 ' Word marks a paragraph with CR alone, so CR LF pairs become CR. For example "1
                 ' Main St" CR LF "Springfield" becomes two paragraphs with no stray character.
-                wrpReplace.Text = OlContact.MailingAddress.Replace(Chr(13) & Chr(10), Chr(13))
+                wrpReplace.Text = OlContact.MailingAddress.Replace(ControlChars.CrLf, ControlChars.Cr)
             End If
             wrpFind.Execute(Word.WdReplace.wdReplaceAll)
 
@@ -257,7 +257,7 @@ Public Class WordAddin
                 wrpReplace.Text = ""
             Else
                 ' Same line-break conversion as the mailing address.
-                wrpReplace.Text = OlContact.OtherAddress.Replace(Chr(13) & Chr(10), Chr(13))
+                wrpReplace.Text = OlContact.OtherAddress.Replace(ControlChars.CrLf, ControlChars.Cr)
             End If
             wrpFind.Execute(Word.WdReplace.wdReplaceAll)
 
