@@ -38,7 +38,7 @@ Public Class ExcelAddin
     Friend Shared Sub UpdateOutlookStatus()
         Dim objSel As InFocus3.IFOutlook.Selection
         Dim objItem As InFocus3.IFOutlook.Item
-        Dim objExplorer As InFocus3.IFOutlook.MAPIFolder
+        Dim objFolder As InFocus3.IFOutlook.MAPIFolder
 
         'If we need to get Outlook
         ComObject.ComRelease(OlApp, True)
@@ -54,9 +54,9 @@ Public Class ExcelAddin
         OlExpl = OlApp.ActiveExplorer
 
         'If we're in Outlook and we have a contacts folder, try to get selected contact
-        If Not OlExpl Is Nothing Then objExplorer = OlExpl.CurrentFolder
-        If Not objExplorer Is Nothing Then
-            If IFOutlook.MAPIFolder.EqualOrParent(objExplorer, OlContactsFolder) Then
+        If Not OlExpl Is Nothing Then objFolder = OlExpl.CurrentFolder
+        If Not objFolder Is Nothing Then
+            If IFOutlook.MAPIFolder.EqualOrParent(objFolder, OlContactsFolder) Then
                 objSel = OlExpl.Selection
                 If objSel.Count > 0 Then
                     objItem = objSel.Item(1)
@@ -77,8 +77,8 @@ Public Class ExcelAddin
             End If
         End If
 
-        ComObject.ComRelease(objExplorer, True)
-        objExplorer = Nothing
+        ComObject.ComRelease(objFolder, True)
+        objFolder = Nothing
 
     End Sub
 
