@@ -29,7 +29,7 @@ Friend Class AppTrack
         Dim ol_link As IFOutlook.Link
         Dim ol_links As IFOutlook.Links
         Dim ol_folder As IFOutlook.MAPIFolder
-        Dim boolean_contact_exists As Boolean
+        Dim inContactsFolder As Boolean
 
         MyBase.mTrackControl_Click()
         ' Saving first gives a new appointment an EntryID before it is tracked.
@@ -41,7 +41,7 @@ Friend Class AppTrack
             ol_link = ol_links(1)
             contact = ol_link.ToContact
             ol_folder = contact.Parent
-            boolean_contact_exists = IFOutlook.MAPIFolder.EqualOrParent(ol_folder, OutlookAddin.OlContactsFolder)
+            inContactsFolder = IFOutlook.MAPIFolder.EqualOrParent(ol_folder, OutlookAddin.OlContactsFolder)
             ComObject.ComRelease(ol_folder, True)
             ComObject.ComRelease(ol_link, True)
         End If
@@ -49,7 +49,7 @@ Friend Class AppTrack
 
         mFormOpening = True
         mTrackForm = New frmAppTrackForm(mAppointment, mAppType)
-        If boolean_contact_exists Then
+        If inContactsFolder Then
             CType(mTrackForm, frmAppTrackForm).LinkItem = contact
         End If
         mTrackForm.Init()
