@@ -464,7 +464,7 @@ Public Class OutlookAddin
 
     Private Shared Sub OlAppItems_ItemChange(ByVal Item As Item) Handles OlAppItems.ItemChange
         Dim tempA As Appointment
-        Dim tempmail As Appointment
+        Dim publicCopy As Appointment
         Dim entrystr As String
         Dim tempitem2 As Appointment
         Dim tempitem As Appointment
@@ -485,21 +485,21 @@ Public Class OutlookAddin
             tempitem = tempA.Copy
             tempitem.Subject = tempitem.Subject & " (copy)"
             tempitem.Save()
-            tempmail = tempitem.Move(OlPublicCalendarFolder)
+            publicCopy = tempitem.Move(OlPublicCalendarFolder)
 
-            Addin.IfDb.Execute("UPDATE appointment SET entryid = '" & tempmail.EntryID & "', subject = '" & Replace(tempA.Subject, "'", "''") & "' WHERE orig_entryid = '" & tempA.EntryID & "'")
+            Addin.IfDb.Execute("UPDATE appointment SET entryid = '" & publicCopy.EntryID & "', subject = '" & Replace(tempA.Subject, "'", "''") & "' WHERE orig_entryid = '" & tempA.EntryID & "'")
         Finally
             ComObject.ComRelease(tempitem2, True)
             ComObject.ComRelease(tempitem, True)
             ComObject.ComRelease(tempA, True)
-            ComObject.ComRelease(tempmail, True)
+            ComObject.ComRelease(publicCopy, True)
         End Try
 
     End Sub
 
     Private Shared Sub OlTaskItems_ItemChange(ByVal Item As Item) Handles OlTaskItems.ItemChange
         Dim tempT As Task
-        Dim tempmail As Task
+        Dim publicCopy As Task
         Dim str As String
 
         Dim tempitem2 As Task
@@ -533,13 +533,13 @@ Public Class OutlookAddin
                     'Nothing to do
             End Select
 
-            tempmail = tempitem.Move(OlPublicTaskFolder)
-            Addin.IfDb.Execute("UPDATE task SET entryid = '" & tempmail.EntryID & "', subject = '" & Replace(tempT.Subject, "'", "''") & "' WHERE orig_entryid = '" & tempT.EntryID & "'")
+            publicCopy = tempitem.Move(OlPublicTaskFolder)
+            Addin.IfDb.Execute("UPDATE task SET entryid = '" & publicCopy.EntryID & "', subject = '" & Replace(tempT.Subject, "'", "''") & "' WHERE orig_entryid = '" & tempT.EntryID & "'")
         Finally
             ComObject.ComRelease(tempitem2, True)
             ComObject.ComRelease(tempitem, True)
             ComObject.ComRelease(tempT, True)
-            ComObject.ComRelease(tempmail, True)
+            ComObject.ComRelease(publicCopy, True)
         End Try
 
     End Sub
@@ -649,13 +649,13 @@ Public Class OutlookAddin
                     If Inspector.IsWordMail Then
                         If showWordWarning Then wordForm.ShowDialog()
                     Else
-                        Dim inboxFolder As MAPIFolder = tempitem.Parent
-                        Dim inbox As Boolean = MAPIFolder.EqualOrParent(inboxFolder, OlInboxFolder)
-                        Dim sent As Boolean = MAPIFolder.EqualOrParent(inboxFolder, OlSentFolder)
+                        Dim parentFolder As MAPIFolder = tempitem.Parent
+                        Dim inbox As Boolean = MAPIFolder.EqualOrParent(parentFolder, OlInboxFolder)
+                        Dim sent As Boolean = MAPIFolder.EqualOrParent(parentFolder, OlSentFolder)
                         Dim realinbox As MAPIFolder = OlNS.GetDefaultFolder(wrpDefaultFolders.Inbox)
-                        Dim otherinbox As Boolean = MAPIFolder.EqualOrParent(inboxFolder, realinbox)
+                        Dim otherinbox As Boolean = MAPIFolder.EqualOrParent(parentFolder, realinbox)
                         newTrack = (otherinbox And tempitem.CreationTime = #1/1/4501 12:00:00 AM#)
-                        ComObject.ComRelease(inboxFolder, True)
+                        ComObject.ComRelease(parentFolder, True)
                         ComObject.ComRelease(realinbox, True)
 
                         If inbox Or sent Or newTrack Then
