@@ -340,7 +340,7 @@ Public Class WordAddin
     End Sub
 
 
-    Private Shared Sub WdApp_DocumentBeforeClose(ByVal workbook As IFWord.Document, ByRef Cancel As Boolean) Handles WdApp.DocumentBeforeClose
+    Private Shared Sub WdApp_DocumentBeforeClose(ByVal doc As IFWord.Document, ByRef Cancel As Boolean) Handles WdApp.DocumentBeforeClose
         Dim wrpDocuments As IFWord.Documents
 
         wrpDocuments = WdApp.Documents
@@ -357,7 +357,7 @@ Public Class WordAddin
         wrpDocuments = Nothing
     End Sub
 
-    Private Shared Sub WdApp_DocumentOpen(ByVal workbook As IFWord.Document) Handles WdApp.DocumentOpen
+    Private Shared Sub WdApp_DocumentOpen(ByVal doc As IFWord.Document) Handles WdApp.DocumentOpen
         ' Opening or creating a document re-enables the buttons disabled when the last one closed.
         With WdButBarTrack
             .Enabled = True
@@ -368,7 +368,7 @@ Public Class WordAddin
         End With
     End Sub
 
-    Private Shared Sub WdApp_NewDocument(ByVal workbook As IFWord.Document) Handles WdApp.NewDocument
+    Private Shared Sub WdApp_NewDocument(ByVal doc As IFWord.Document) Handles WdApp.NewDocument
         With WdButBarTrack
             .Enabled = True
         End With
