@@ -567,7 +567,7 @@ Public Class OutlookAddin
         optionsForm = Nothing
     End Sub
 
-    Private Shared Sub OfButBarOptions_Click() Handles IfButBarOptions.Click
+    Private Shared Sub IfButBarOptions_Click() Handles IfButBarOptions.Click
         OptionsClicked()
     End Sub
 
@@ -721,7 +721,7 @@ Public Class OutlookAddin
 
     End Sub
 
-    Private Shared Sub OfButBarTrackView_Click() Handles IfButBarTrackView.Click
+    Private Shared Sub IfButBarTrackView_Click() Handles IfButBarTrackView.Click
         trackView.Init("")
         trackView.Show()
         trackView.BringToFront()
