@@ -94,9 +94,9 @@ Partial Friend Class frmTaskTrackForm
         If mProjId <> 0 Then
             sql = sql & "proj_id, "
         End If
-        sql = sql & "subject, owner, contact, start_date, due_date, entryid, orig_entryid) VALUES (" & CInt(mCompId)
+        sql = sql & "subject, owner, contact, start_date, due_date, entryid, orig_entryid) VALUES (" & mCompId
         If Not mProjId = 0 Then
-            sql = sql & ", " & CInt(mProjId)
+            sql = sql & ", " & mProjId
         End If
         sql = sql & ", '" & _
             Database.ConvertString(txtSubject.Text, "") & "', '" & _
