@@ -21,7 +21,7 @@ Public Class frmSelectCompany
         mDataAdapter.Fill(mDataView.Table)
     End Sub
 
-    Private Sub DataView1_ListChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles mDataView.ListChanged
+    Private Sub mDataView_ListChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles mDataView.ListChanged
         Cursor.Current = Cursors.WaitCursor
         With lstCompanies.Items
             .Clear()
