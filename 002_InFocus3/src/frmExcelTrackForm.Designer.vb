@@ -10,7 +10,7 @@
         End If
         MyBase.Dispose(disposing)
     End Sub
-    Public WithEvents fraAppData As System.Windows.Forms.GroupBox
+    Public WithEvents fraDocData As System.Windows.Forms.GroupBox
     Public WithEvents lblContact As System.Windows.Forms.Label
     Public WithEvents txtContact As System.Windows.Forms.TextBox
     Public WithEvents lblTitle As System.Windows.Forms.Label
@@ -29,14 +29,14 @@
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmExcelTrackForm))
-        Me.fraAppData = New System.Windows.Forms.GroupBox()
+        Me.fraDocData = New System.Windows.Forms.GroupBox()
         Me.txtTitle = New System.Windows.Forms.TextBox()
         Me.txtContact = New System.Windows.Forms.TextBox()
         Me.txtAuthor = New System.Windows.Forms.TextBox()
         Me.lblTitle = New System.Windows.Forms.Label()
         Me.lblContact = New System.Windows.Forms.Label()
         Me.lblAuthor = New System.Windows.Forms.Label()
-        Me.fraAppData.SuspendLayout()
+        Me.fraDocData.SuspendLayout()
         Me.SuspendLayout()
         '
         'cmdOk
@@ -59,21 +59,21 @@
         '
         Me.cmdCancel.Name = "cmdCancel"
         '
-        'fraAppData
+        'fraDocData
         '
-        Me.fraAppData.Controls.Add(Me.txtTitle)
-        Me.fraAppData.Controls.Add(Me.txtContact)
-        Me.fraAppData.Controls.Add(Me.txtAuthor)
-        Me.fraAppData.Controls.Add(Me.lblTitle)
-        Me.fraAppData.Controls.Add(Me.lblContact)
-        Me.fraAppData.Controls.Add(Me.lblAuthor)
-        Me.fraAppData.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.fraAppData.Location = New System.Drawing.Point(8, 0)
-        Me.fraAppData.Name = "fraAppData"
-        Me.fraAppData.Size = New System.Drawing.Size(344, 120)
-        Me.fraAppData.TabIndex = 13
-        Me.fraAppData.TabStop = False
-        Me.fraAppData.Text = "Document Data"
+        Me.fraDocData.Controls.Add(Me.txtTitle)
+        Me.fraDocData.Controls.Add(Me.txtContact)
+        Me.fraDocData.Controls.Add(Me.txtAuthor)
+        Me.fraDocData.Controls.Add(Me.lblTitle)
+        Me.fraDocData.Controls.Add(Me.lblContact)
+        Me.fraDocData.Controls.Add(Me.lblAuthor)
+        Me.fraDocData.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.fraDocData.Location = New System.Drawing.Point(8, 0)
+        Me.fraDocData.Name = "fraDocData"
+        Me.fraDocData.Size = New System.Drawing.Size(344, 120)
+        Me.fraDocData.TabIndex = 13
+        Me.fraDocData.TabStop = False
+        Me.fraDocData.Text = "Document Data"
         '
         'txtTitle
         '
@@ -127,15 +127,15 @@
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(354, 343)
-        Me.Controls.Add(Me.fraAppData)
+        Me.Controls.Add(Me.fraDocData)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "frmExcelTrackForm"
         Me.Text = "Track Workbook"
-        Me.Controls.SetChildIndex(Me.fraAppData, 0)
+        Me.Controls.SetChildIndex(Me.fraDocData, 0)
         Me.Controls.SetChildIndex(Me.cmdOk, 0)
         Me.Controls.SetChildIndex(Me.cmdCancel, 0)
         Me.Controls.SetChildIndex(Me.fraTrackData, 0)
-        Me.fraAppData.ResumeLayout(False)
+        Me.fraDocData.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
