@@ -132,8 +132,7 @@ Namespace IFExcel
 
     Public ReadOnly Property Saved() As Boolean
       Get
-        Dim value As Boolean = mWorkbook.Saved
-        Saved = value
+        Saved = mWorkbook.Saved
       End Get
     End Property
 

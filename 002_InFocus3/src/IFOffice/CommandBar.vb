@@ -362,8 +362,7 @@ Namespace IFOffice
             End Sub
             Function AddButton() As Button
                 ' Added as temporary, like CommandBar.AddButton.
-                Dim Result As New Button(CType(mPopup.Controls.Add(Office.MsoControlType.msoControlButton, , , , True), Office.CommandBarButton))
-                Return Result
+                Return New Button(CType(mPopup.Controls.Add(Office.MsoControlType.msoControlButton, , , , True), Office.CommandBarButton))
             End Function
         End Class
 

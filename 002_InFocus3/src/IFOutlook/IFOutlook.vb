@@ -24,8 +24,7 @@ Namespace IFOutlook
         End Sub
         Public ReadOnly Property Name() As String
             Get
-                Dim Result As String = mCurrentUser.Name
-                Return Result
+                Return mCurrentUser.Name
             End Get
         End Property
     End Class
