@@ -3,11 +3,11 @@ Namespace IFOutlook
 ''' Values match Outlook's default-folder constants; renumbering selects another folder.
 ''' </summary>
 Public Enum wrpDefaultFolders
-    Calendar = 9
-    Contacts = 10
-    Drafts = 16
-    Inbox = 6
-    SentMail = 5
-    Tasks = 13
+    Calendar = Outlook.OlDefaultFolders.olFolderCalendar
+    Contacts = Outlook.OlDefaultFolders.olFolderContacts
+    Drafts = Outlook.OlDefaultFolders.olFolderDrafts
+    Inbox = Outlook.OlDefaultFolders.olFolderInbox
+    SentMail = Outlook.OlDefaultFolders.olFolderSentMail
+    Tasks = Outlook.OlDefaultFolders.olFolderTasks
 End Enum
 End Namespace

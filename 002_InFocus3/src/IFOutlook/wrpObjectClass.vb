@@ -3,9 +3,9 @@ Namespace IFOutlook
 ''' Values match Outlook's item class constants; keep them unchanged.
 ''' </summary>
 Public Enum wrpObjectClass
-    Appointment = 26
-    Contact = 40
-    Mail = 43
-    Task = 48
+    Appointment = Outlook.OlObjectClass.olAppointment
+    Contact = Outlook.OlObjectClass.olContact
+    Mail = Outlook.OlObjectClass.olMail
+    Task = Outlook.OlObjectClass.olTask
 End Enum
 End Namespace
