@@ -17,9 +17,9 @@ Public Class Application
     ''' </summary>
     Public Shadows Event Quit()
     Public Shadows Event DocumentChange()
-    Public Shadows Event NewDocument(ByVal workbook As Document)
-    Public Shadows Event DocumentOpen(ByVal workbook As Document)
-    Public Shadows Event DocumentBeforeClose(ByVal workbook As Document, ByRef Cancel As Boolean)
+    Public Shadows Event NewDocument(ByVal doc As Document)
+    Public Shadows Event DocumentOpen(ByVal doc As Document)
+    Public Shadows Event DocumentBeforeClose(ByVal doc As Document, ByRef Cancel As Boolean)
 
     Public Sub New(ByVal app As Object)
         MyBase.New(app)
