@@ -86,8 +86,7 @@ Partial Friend Class frmTrackView
             type = "folder"
         End If
 
-        Dim convertedValue As String = Database.ConvertString(path, "")
-        Dim sSql As String = "INSERT INTO document (comp_id, proj_id, author, contact, title, location, doc_date, type) VALUES (" & mCompId & ", " & mProjId & ", '" & Database.ConvertString(Environment.UserName, "") & "', '" & contactName & "', '" & convertedValue & "', '" & Database.ConvertString(path, "") & "', '" & Now() & "', '" & type & "')"
+        Dim sSql As String = "INSERT INTO document (comp_id, proj_id, author, contact, title, location, doc_date, type) VALUES (" & mCompId & ", " & mProjId & ", '" & Database.ConvertString(Environment.UserName, "") & "', '" & contactName & "', '" & Database.ConvertString(path, "") & "', '" & Database.ConvertString(path, "") & "', '" & Now() & "', '" & type & "')"
 
         InFocus3.Addin.IfDb.Execute(sSql)
     End Sub
