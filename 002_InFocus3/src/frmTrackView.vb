@@ -353,13 +353,13 @@ Partial Friend Class frmTrackView
         Dim itm As ListViewItem
 
         Dim sub1 As ListViewItem.ListViewSubItem
-        Dim contact As String
+        Dim path As String
         Dim title As String
         Dim tag As Collection
 
         While rs.Read()
             tag = New Collection
-            contact = rs.GetString(5)
+            path = rs.GetString(5)
             title = rs.GetString(0)
             tag.Add(rs.GetValue(6), "doc_id")
 
@@ -373,16 +373,16 @@ Partial Friend Class frmTrackView
                 tag.Add(enmItemType.itFolder, "type")
             End If
 
-            itm.ImageIndex = FileInfo.Shell32.GetIconIndex(contact, FileInfo.Shell32.IconSize.Small)
+            itm.ImageIndex = FileInfo.Shell32.GetIconIndex(path, FileInfo.Shell32.IconSize.Small)
 
-            If IO.File.Exists(contact) Then
-                lvwTracks.SetToolTipText(itm, FileInfo.Shell32.GetTypeName(contact))
-            ElseIf IO.Directory.Exists(contact) Then
+            If IO.File.Exists(path) Then
+                lvwTracks.SetToolTipText(itm, FileInfo.Shell32.GetTypeName(path))
+            ElseIf IO.Directory.Exists(path) Then
                 lvwTracks.SetToolTipText(itm, "Folder")
             End If
 
-            sub1 = itm.SubItems.Add(contact)
-            tag.Add(contact, "loc")
+            sub1 = itm.SubItems.Add(path)
+            tag.Add(path, "loc")
             If rs.IsDBNull(1) Then
                 sub1 = itm.SubItems.Add("<none>")
                 tag.Add(0, "projid")
