@@ -535,43 +535,43 @@ Partial Friend Class frmTrackView
     End Sub
 
     Private Sub DeleteMail(ByVal id As Integer)
-        Dim ID1 As String = InFocus3.Addin.IfDb.Scalar("SELECT entryid FROM email WHERE mail_id = " & id)
-        If Not ID1 = "" Then
+        Dim entryId As String = InFocus3.Addin.IfDb.Scalar("SELECT entryid FROM email WHERE mail_id = " & id)
+        If Not entryId = "" Then
             Dim item As IFOutlook.Mail
             Try
-                item = OutlookAddin.OlNS.GetItemFromID(ID1, OutlookAddin.OlPublicMailFolder.StoreId)
+                item = OutlookAddin.OlNS.GetItemFromID(entryId, OutlookAddin.OlPublicMailFolder.StoreId)
             Catch
             End Try
             If Not item Is Nothing Then item.Delete()
-            InFocus3.Addin.IfDb.Execute("DELETE * FROM email WHERE entryid = '" & ID1 & "'")
+            InFocus3.Addin.IfDb.Execute("DELETE * FROM email WHERE entryid = '" & entryId & "'")
             ComObject.ComRelease(item, True)
         End If
     End Sub
 
     Private Sub DeleteApp(ByVal id As Integer)
-        Dim id1 As String = InFocus3.Addin.IfDb.Scalar("SELECT entryid FROM appointment WHERE app_id = " & id)
-        If Not id1 = "" Then
+        Dim entryId As String = InFocus3.Addin.IfDb.Scalar("SELECT entryid FROM appointment WHERE app_id = " & id)
+        If Not entryId = "" Then
             Dim item As IFOutlook.Appointment
             Try
-                item = OutlookAddin.OlNS.GetItemFromID(id1, OutlookAddin.OlPublicCalendarFolder.StoreId)
+                item = OutlookAddin.OlNS.GetItemFromID(entryId, OutlookAddin.OlPublicCalendarFolder.StoreId)
             Catch
             End Try
             If Not item Is Nothing Then item.Delete()
-            InFocus3.Addin.IfDb.Execute("DELETE * FROM appointment WHERE entryid = '" & id1 & "'")
+            InFocus3.Addin.IfDb.Execute("DELETE * FROM appointment WHERE entryid = '" & entryId & "'")
             ComObject.ComRelease(item, True)
         End If
     End Sub
 
     Private Sub DeleteTask(ByVal id As Integer)
-        Dim id1 As String = InFocus3.Addin.IfDb.Scalar("SELECT entryid FROM task WHERE task_id = " & id)
-        If Not id1 = "" Then
+        Dim entryId As String = InFocus3.Addin.IfDb.Scalar("SELECT entryid FROM task WHERE task_id = " & id)
+        If Not entryId = "" Then
             Dim item As IFOutlook.Task
             Try
-                item = OutlookAddin.OlNS.GetItemFromID(id1, OutlookAddin.OlPublicTaskFolder.StoreId)
+                item = OutlookAddin.OlNS.GetItemFromID(entryId, OutlookAddin.OlPublicTaskFolder.StoreId)
             Catch
             End Try
             If Not item Is Nothing Then item.Delete()
-            InFocus3.Addin.IfDb.Execute("DELETE * FROM task WHERE entryid = '" & id1 & "'")
+            InFocus3.Addin.IfDb.Execute("DELETE * FROM task WHERE entryid = '" & entryId & "'")
             ComObject.ComRelease(item, True)
         End If
     End Sub
