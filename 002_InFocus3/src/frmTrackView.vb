@@ -435,13 +435,13 @@ Partial Friend Class frmTrackView
         End If
 
         lvwTracks.Sort()
-        Dim projSelected As Boolean = lvwTracks.SelectedItems.Count > 0
-        mniDelete.Enabled = projSelected
-        mmiDelete.Enabled = projSelected
-        mmiAssign.Enabled = projSelected
-        mniAssign.Enabled = projSelected
-        mniOpen.Enabled = projSelected
-        mmiOpen.Enabled = projSelected
+        Dim itemSelected As Boolean = lvwTracks.SelectedItems.Count > 0
+        mniDelete.Enabled = itemSelected
+        mmiDelete.Enabled = itemSelected
+        mmiAssign.Enabled = itemSelected
+        mniAssign.Enabled = itemSelected
+        mniOpen.Enabled = itemSelected
+        mmiOpen.Enabled = itemSelected
     End Sub
 
     Private Sub NewMail()
@@ -683,13 +683,13 @@ Partial Friend Class frmTrackView
     End Sub
 
     Private Sub lvwTracks_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwTracks.SelectedIndexChanged
-        Dim projSelected As Boolean = lvwTracks.SelectedItems.Count > 0
-        mniDelete.Enabled = projSelected
-        mmiDelete.Enabled = projSelected
-        mmiAssign.Enabled = projSelected
-        mniAssign.Enabled = projSelected
-        mniOpen.Enabled = projSelected
-        mmiOpen.Enabled = projSelected
+        Dim itemSelected As Boolean = lvwTracks.SelectedItems.Count > 0
+        mniDelete.Enabled = itemSelected
+        mmiDelete.Enabled = itemSelected
+        mmiAssign.Enabled = itemSelected
+        mniAssign.Enabled = itemSelected
+        mniOpen.Enabled = itemSelected
+        mmiOpen.Enabled = itemSelected
     End Sub
 
     Private Sub lvwTracks_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwTracks.DoubleClick
