@@ -1034,7 +1034,7 @@ Partial Friend Class frmTrackView
         InFocus3.Addin.HelpClicked()
     End Sub
 
-    Private Sub mnuAssign_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mniAssign.Click
+    Private Sub mniAssign_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mniAssign.Click
         AssignToProject()
     End Sub
 
