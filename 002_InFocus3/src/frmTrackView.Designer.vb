@@ -67,7 +67,7 @@ Partial Class frmTrackView
 	Public WithEvents mamTrackView As System.Windows.Forms.MainMenu
 	Public WithEvents mniSep2 As System.Windows.Forms.MenuItem
 	Public WithEvents mniSep1 As System.Windows.Forms.MenuItem
-	Public WithEvents mniSep3 As System.Windows.Forms.MenuItem
+	Public WithEvents mmiNew As System.Windows.Forms.MenuItem
 	Public WithEvents mniSep4 As System.Windows.Forms.MenuItem
 	Public WithEvents mniSep5 As System.Windows.Forms.MenuItem
 	Public WithEvents fraProjects As System.Windows.Forms.GroupBox
@@ -138,7 +138,7 @@ Partial Class frmTrackView
         Me.ofdTrackFile = New System.Windows.Forms.OpenFileDialog
         Me.mamTrackView = New System.Windows.Forms.MainMenu
         Me.mmiFile = New System.Windows.Forms.MenuItem
-        Me.mniSep3 = New System.Windows.Forms.MenuItem
+        Me.mmiNew = New System.Windows.Forms.MenuItem
         Me.mmiNewMail = New System.Windows.Forms.MenuItem
         Me.mmiNewApp = New System.Windows.Forms.MenuItem
         Me.mmiTask = New System.Windows.Forms.MenuItem
@@ -489,14 +489,14 @@ Partial Class frmTrackView
         'mmiFile
         '
         Me.mmiFile.Index = 0
-        Me.mmiFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mniSep3, Me.mniSep4, Me.mniExit})
+        Me.mmiFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mmiNew, Me.mniSep4, Me.mniExit})
         Me.mmiFile.Text = "&File"
         '
-        'mniSep3
+        'mmiNew
         '
-        Me.mniSep3.Index = 0
-        Me.mniSep3.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mmiNewMail, Me.mmiNewApp, Me.mmiTask, Me.mmiNewNote, Me.mmiNewDoc, Me.mmiNewFile, Me.mmiNewFolder})
-        Me.mniSep3.Text = "&New"
+        Me.mmiNew.Index = 0
+        Me.mmiNew.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mmiNewMail, Me.mmiNewApp, Me.mmiTask, Me.mmiNewNote, Me.mmiNewDoc, Me.mmiNewFile, Me.mmiNewFolder})
+        Me.mmiNew.Text = "&New"
         '
         'mmiNewMail
         '
