@@ -23,7 +23,7 @@ Partial Class frmNoteViewForm
     Public WithEvents txtCompany As System.Windows.Forms.TextBox
     Public WithEvents lblCompany As System.Windows.Forms.Label
     Public WithEvents lblProject As System.Windows.Forms.Label
-    Public WithEvents frmTrackData As System.Windows.Forms.GroupBox
+    Public WithEvents fraTrackData As System.Windows.Forms.GroupBox
     '----- TEMPLATE CODE: Do not modify using the code editor. Use the actual Form Designer.
 	'May be modified using: Properties window, Form menu (Format & Size & Position)
 	'NOTE: The following procedure is required by the Windows Form Designer
@@ -35,13 +35,13 @@ Partial Class frmNoteViewForm
         Me.txtText = New System.Windows.Forms.TextBox
         Me.lblFrom = New System.Windows.Forms.Label
         Me.lblText = New System.Windows.Forms.Label
-        Me.frmTrackData = New System.Windows.Forms.GroupBox
+        Me.fraTrackData = New System.Windows.Forms.GroupBox
         Me.txtProject = New System.Windows.Forms.TextBox
         Me.txtCompany = New System.Windows.Forms.TextBox
         Me.lblCompany = New System.Windows.Forms.Label
         Me.lblProject = New System.Windows.Forms.Label
         Me.fraNoteData.SuspendLayout()
-        Me.frmTrackData.SuspendLayout()
+        Me.fraTrackData.SuspendLayout()
         Me.SuspendLayout()
         '
         'cmdClose
@@ -128,19 +128,19 @@ Partial Class frmNoteViewForm
         Me.lblText.TabIndex = 6
         Me.lblText.Text = "Text:"
         '
-        'frmTrackData
+        'fraTrackData
         '
-        Me.frmTrackData.BackColor = System.Drawing.SystemColors.Control
-        Me.frmTrackData.Controls.AddRange(New System.Windows.Forms.Control() {Me.txtProject, Me.txtCompany, Me.lblCompany, Me.lblProject})
-        Me.frmTrackData.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.frmTrackData.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.frmTrackData.Location = New System.Drawing.Point(8, 256)
-        Me.frmTrackData.Name = "frmTrackData"
-        Me.frmTrackData.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.frmTrackData.Size = New System.Drawing.Size(233, 81)
-        Me.frmTrackData.TabIndex = 0
-        Me.frmTrackData.TabStop = False
-        Me.frmTrackData.Text = "Tracking Data"
+        Me.fraTrackData.BackColor = System.Drawing.SystemColors.Control
+        Me.fraTrackData.Controls.AddRange(New System.Windows.Forms.Control() {Me.txtProject, Me.txtCompany, Me.lblCompany, Me.lblProject})
+        Me.fraTrackData.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.fraTrackData.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.fraTrackData.Location = New System.Drawing.Point(8, 256)
+        Me.fraTrackData.Name = "fraTrackData"
+        Me.fraTrackData.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.fraTrackData.Size = New System.Drawing.Size(233, 81)
+        Me.fraTrackData.TabIndex = 0
+        Me.fraTrackData.TabStop = False
+        Me.fraTrackData.Text = "Tracking Data"
         '
         'txtProject
         '
@@ -203,7 +203,7 @@ Partial Class frmNoteViewForm
         Me.AcceptButton = Me.cmdClose
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(245, 377)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.cmdClose, Me.fraNoteData, Me.frmTrackData})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.cmdClose, Me.fraNoteData, Me.fraTrackData})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Location = New System.Drawing.Point(4, 23)
@@ -211,7 +211,7 @@ Partial Class frmNoteViewForm
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "View Note"
         Me.fraNoteData.ResumeLayout(False)
-        Me.frmTrackData.ResumeLayout(False)
+        Me.fraTrackData.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
