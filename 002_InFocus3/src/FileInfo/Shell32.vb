@@ -120,9 +120,9 @@ Friend Class Shell32
         Convert.ToInt32(SHGFI_USEFILEATTRIBUTES)
 
         If size = IconSize.Small Then
-            uFlags = Convert.ToInt32(uFlags) Or Convert.ToInt32(SHGFI_SMALLICON)
+            uFlags = uFlags Or Convert.ToInt32(SHGFI_SMALLICON)
         Else
-            uFlags = Convert.ToInt32(uFlags) Or Convert.ToInt32(SHGFI_LARGEICON)
+            uFlags = uFlags Or Convert.ToInt32(SHGFI_LARGEICON)
         End If
 
         Dim retVal As Integer
