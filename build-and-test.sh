@@ -9,6 +9,7 @@ trap 'rm -rf "$scratch"' EXIT
 # The tests keep their settings, mailbox and documents apart from a real installation's.
 export HOME="$scratch" TMPDIR="$scratch" MONO_IOMAP=all MONO_REGISTRY_PATH="$scratch/registry" OUTLOOK_STANDIN_MAILBOX="$scratch/mailbox.xml" \
   WORD_STANDIN_DOCS="$scratch/docs" EXCEL_STANDIN_DOCS="$scratch/docs" PATH="$PWD/stubs/Explorer/bin/Debug/net48:$PATH"
-xvfb-run -a mono "$runner" tests/InFocus.Tests/bin/Debug/net48/InFocus.Tests.dll -noshadow -parallel none | tee "$scratch/out"
+xvfb-run -a -e "$scratch/xvfb.log" mono "$runner" tests/InFocus.Tests/bin/Debug/net48/InFocus.Tests.dll -noshadow -parallel none | tee "$scratch/out" || status=$?
 grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*' "$scratch/out" | tail -1 |
   awk -F'[:,] *' '{ printf "tests: %d passed, %d failed\n", $2 - $6, $6 }'
+[ -z "${status:-}" ] || { echo "Xvfb said:"; cat "$scratch/xvfb.log"; exit "$status"; }
